@@ -1,0 +1,44 @@
+Imports System.Windows.Forms
+Imports Inventor
+Imports Newtonsoft.Json
+Imports System.IO
+Imports System.Drawing.Drawing2D
+Imports System.Data.OleDb
+Public Class Cls_OpenVault
+    Sub Open_idw_from_Vault(ByVal ODoc As Inventor.Document)
+        ' Drawing documents only get a message here; every other document type goes on to the
+        ' branch below.
+        If ODoc.DocumentType = DocumentTypeEnum.kDrawingDocumentObject Then
+            MsgBox("当前文档是工程图")
+        Else
+            Dim Server(1) As String
+            Server(0) = "192.168.1.118"
+            Server(1) = "vault.example"
+
+            Dim Doc_Name As String = ODoc.FullFileName
+
+        End If
+    End Sub
+    Function VaultIdwExist(ByVal path As String) As Boolean
+        Dim Server(1) As String
+        Server(0) = "192.168.1.118"
+        Server(1) = "vault.example"
+        Return False
+    End Function
+    ''' <summary>
+    ''' Returns "是" when Boo_FileExist accepts the path; otherwise flag is never assigned, so the
+    ''' result is Nothing.
+    ''' </summary>
+    Function Check_file_exist_by_path(ByVal path As String) As String
+        Dim flag As String
+        Dim Server(1) As String
+        Server(0) = "192.168.1.118"
+        Server(1) = "vault.example"
+
+        If Boo_FileExist(path) Then
+            flag = "是"
+        End If
+        Return flag
+    End Function
+
+End Class

@@ -1,0 +1,4 @@
+Partial Public Class DORDERIXForm
+    Inherits System.Windows.Forms.Form
+
+End Class
