@@ -91,7 +91,7 @@ Public Class BOM_MXL_SYN_Form
             End If
         End If
 
-        Dim url As String = "http://192.168.1.211:8089/inv/"
+        Dim url As String = BomServerUrl & "/inv/"
 
         Dim odoc = g_inventorApplication.ActiveDocument
         Dim mx As Mingxi = Get_mx(odoc)

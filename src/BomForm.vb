@@ -407,7 +407,7 @@ Public Class BomForm
 
     Private Sub Send_to_server_Button_Click(sender As Object, e As EventArgs) Handles Send_to_server_Button.Click
 
-        Dim urlpath As String = "http://192.168.1.211:8089/inv/"
+        Dim urlpath As String = BomServerUrl & "/inv/"
 
         Dim odoc As Document = g_inventorApplication.ActiveDocument
         Dim asmdoc As Document = odoc.ReferencedDocuments(1)

@@ -12,7 +12,7 @@ Public Class Cls_OpenVault
             MsgBox("当前文档是工程图")
         Else
             Dim Server(1) As String
-            Server(0) = "192.168.1.118"
+            Server(0) = VaultServer
             Server(1) = "vault.example"
 
             Dim Doc_Name As String = ODoc.FullFileName
@@ -21,7 +21,7 @@ Public Class Cls_OpenVault
     End Sub
     Function VaultIdwExist(ByVal path As String) As Boolean
         Dim Server(1) As String
-        Server(0) = "192.168.1.118"
+        Server(0) = VaultServer
         Server(1) = "vault.example"
         Return False
     End Function
@@ -32,7 +32,7 @@ Public Class Cls_OpenVault
     Function Check_file_exist_by_path(ByVal path As String) As String
         Dim flag As String
         Dim Server(1) As String
-        Server(0) = "192.168.1.118"
+        Server(0) = VaultServer
         Server(1) = "vault.example"
 
         If Boo_FileExist(path) Then

@@ -5,7 +5,7 @@ Imports System.IO
 Partial Public Class DORDERIXForm
     Inherits System.Windows.Forms.Form
 
-    Private Sub FormEvents_OnActivateDocument(DocumentObject As _Document, BeforeOrAfter As EventTimingEnum, Context As NameValueMap, ByRef HandlingCode As HandlingCodeEnum)
+    Private Sub FormEvents_OnActivateDocument(DocumentObject As _Document, BeforeOrAfter As EventTimingEnum, Context As NameValueMap, ByRef HandlingCode As HandlingCodeEnum) Handles FormEvents.OnActivateDocument
         ' The event fires both before and after activation. Only after it does ActiveDocument
         ' return the newly activated document.
         If BeforeOrAfter = EventTimingEnum.kAfter Then
@@ -142,7 +142,7 @@ Partial Public Class DORDERIXForm
         OpenFolderAndSelectSpecialFile(model_path)
     End Sub
 
-    Private Sub OuserInputEvents_OnUnSelect(UnSelectedEntities As ObjectsEnumerator, SelectionDevice As SelectionDeviceEnum, ModelPosition As Point, ViewPosition As Point2d, View As View)
+    Private Sub OuserInputEvents_OnUnSelect(UnSelectedEntities As ObjectsEnumerator, SelectionDevice As SelectionDeviceEnum, ModelPosition As Point, ViewPosition As Point2d, View As View) Handles OuserInputEvents.OnUnSelect
         ' BeginInvoke queues the work on the form's thread and runs it after this event handler
         ' returns, so the SelectSet is read later rather than inside the event.
         BeginInvoke(New MethodInvoker(Sub()
@@ -202,14 +202,14 @@ Partial Public Class DORDERIXForm
 
                                       End Sub))
     End Sub
-    Private Sub OuserInputEvents_OnSelect(JustSelectedEntities As ObjectsEnumerator, ByRef MoreSelectedEntities As ObjectCollection, SelectionDevice As SelectionDeviceEnum, ModelPosition As Point, ViewPosition As Point2d, View As View)
+    Private Sub OuserInputEvents_OnSelect(JustSelectedEntities As ObjectsEnumerator, ByRef MoreSelectedEntities As ObjectCollection, SelectionDevice As SelectionDeviceEnum, ModelPosition As Point, ViewPosition As Point2d, View As View) Handles OuserInputEvents.OnSelect
         BeginInvoke(New MethodInvoker(Sub()
                                           Dim vjustselectedobj As Object
                                           vjustselectedobj = JustSelectedEntities.Item(1)
                                       End Sub))
     End Sub
 
-    Private Sub OuserInputEvents_OnDoubleClick(SelectedEntities As ObjectsEnumerator, SelectionDevice As SelectionDeviceEnum, Button As MouseButtonEnum, ShiftKeys As ShiftStateEnum, ModelPosition As Point, ViewPosition As Point2d, View As View, AdditionalInfo As NameValueMap, ByRef HandlingCode As HandlingCodeEnum)
+    Private Sub OuserInputEvents_OnDoubleClick(SelectedEntities As ObjectsEnumerator, SelectionDevice As SelectionDeviceEnum, Button As MouseButtonEnum, ShiftKeys As ShiftStateEnum, ModelPosition As Point, ViewPosition As Point2d, View As View, AdditionalInfo As NameValueMap, ByRef HandlingCode As HandlingCodeEnum) Handles OuserInputEvents.OnDoubleClick
         Dim odoc As Document
         Dim sel As SelectSet
 

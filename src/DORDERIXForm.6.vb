@@ -197,7 +197,7 @@ Partial Public Class DORDERIXForm
     End Sub
 
     Private Sub ToolStripButton6_Click(sender As Object, e As EventArgs) Handles ToolStripButton6.Click
-        Dim VaultInfoInput As New VaultInfoInput
+        Dim VaultInfoInput As New LOGIN
         VaultInfoInput.Show(New WindowWrapper(g_inventorApplication.MainFrameHWND))
     End Sub
 
@@ -277,7 +277,7 @@ Partial Public Class DORDERIXForm
         ' An empty part number skips the stock query.
         If LiaoHaoTextBox.Text <> "" Then
 
-            Dim ss As String = "http://192.168.1.211:8089/kucun"
+            Dim ss As String = BomServerUrl & "/kucun"
 
 
             Dim oData As String = GetData(ss, LiaoHaoTextBox.Text)
@@ -321,7 +321,7 @@ Partial Public Class DORDERIXForm
 
         End If
 
-        Dim ss As String = "http://192.168.1.211:8089/inv/"
+        Dim ss As String = BomServerUrl & "/inv/"
 
 
         Dim oDrawDoc As Document = g_inventorApplication.ActiveDocument

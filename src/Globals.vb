@@ -37,8 +37,19 @@ Public Module Globals
         Private _hwnd As IntPtr
     End Class
     Public ClientType As String = "free" 'free | Pro | Ent
-    Public latestVersionApiUrl As String = "https://updates.example/api/latest-version/"
-    Public enableApiUrl As String = "https://updates.example/api/enable/"
+    ' 服务地址由环境变量设置，未设置时为原地址
+    Private Function Setting(name As String, defaultValue As String) As String
+        Return If(Environment.GetEnvironmentVariable(name), defaultValue)
+    End Function
+    Public BomServerUrl As String = Setting("SELNOTRA_BOM_SERVER", "http://192.168.1.211:8089")
+    Public VaultServer As String = Setting("SELNOTRA_VAULT_SERVER", "192.168.1.118")
+    Public PortalUrl As String = Setting("SELNOTRA_PORTAL", "https://portal.example")
+    Public latestVersionApiUrl As String = Setting("SELNOTRA_UPDATES", "https://updates.example") & "/api/latest-version/"
+    Public enableApiUrl As String = Setting("SELNOTRA_UPDATES", "https://updates.example") & "/api/enable/"
+    Public UserToken As String = ""
+    Public UserType As String = ""
+    Public SelnotraUserID As String = ""
+    Public RefreshToken As String = ""
     ''' <summary>
     ''' Any failure, including a missing GuidAttribute, yields an empty string rather than an
     ''' exception.

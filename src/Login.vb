@@ -143,7 +143,7 @@ Public Class LOGIN
             })
             Dim content = New StringContent(payload, Encoding.UTF8, "application/json")
 
-            Dim response = Await client.PostAsync("https://portal.example/api/login/", content)
+            Dim response = Await client.PostAsync(PortalUrl & "/api/login/", content)
 
             responseData = Await response.Content.ReadAsStringAsync()
 
@@ -215,7 +215,7 @@ Public Class LOGIN
     Private Async Function GetUserInfoAsync(token As String) As Task(Of Dictionary(Of String, Object))
         Dim client = New HttpClient()
         client.DefaultRequestHeaders.Authorization = New Headers.AuthenticationHeaderValue("Bearer", token)
-        Dim response = Await client.GetAsync("https://portal.example/api/userinfo/")
+        Dim response = Await client.GetAsync(PortalUrl & "/api/userinfo/")
         ' A 401 triggers one refresh attempt and at most one retry. Any other non-success status
         ' gives Nothing.
         If response.StatusCode = Net.HttpStatusCode.Unauthorized Then
@@ -224,7 +224,7 @@ Public Class LOGIN
             If refreshed Then
                 ' 重新请求
                 client.DefaultRequestHeaders.Authorization = New Headers.AuthenticationHeaderValue("Bearer", token)
-                response = Await client.GetAsync("https://portal.example/api/userinfo/")
+                response = Await client.GetAsync(PortalUrl & "/api/userinfo/")
             End If
         End If
         ' The body is read before the status check, so it is consumed on every path.

@@ -127,7 +127,7 @@ Public Class clsDocInfo
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    ReadOnly Property DaiHao() As String
+    Property DaiHao() As String
         Get
             Dim sName As String = System.IO.Path.GetFileNameWithoutExtension(odoc.FullFileName)
             Dim FileName As String
@@ -148,6 +148,9 @@ Public Class clsDocInfo
             End If
             Return sDaiHao
         End Get
+        Set(value As String)
+            Me.Invproperty("代号", "Inventor User Defined Properties") = value
+        End Set
     End Property
 
     ''' <summary>
@@ -156,7 +159,7 @@ Public Class clsDocInfo
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    ReadOnly Property MingCheng() As String
+    Property MingCheng() As String
         Get
             Dim sName As String = System.IO.Path.GetFileNameWithoutExtension(odoc.FullFileName)
             Dim FileName As String
@@ -176,6 +179,9 @@ Public Class clsDocInfo
             End If
             Return FileName
         End Get
+        Set(value As String)
+            Me.Invproperty("名称", "Inventor User Defined Properties") = value
+        End Set
     End Property
 
     ''' <summary>
@@ -262,7 +268,7 @@ Public Class clsDocInfo
         End Get
     End Property
 
-    ReadOnly Property BiaoZhu() As String
+    Property BiaoZhu() As String
         Get
             Dim DocType As String = GetDocumentType()
             Dim temp As String = ""
@@ -280,21 +286,30 @@ Public Class clsDocInfo
             End Select
             Return temp
         End Get
+        Set(value As String)
+            Me.Invproperty("规格材料", "Inventor User Defined Properties") = value
+        End Set
     End Property
 
-    ReadOnly Property Mass() As String
+    Property Mass() As String
         Get
             Return Getmass()
         End Get
+        Set(value As String)
+            Me.Invproperty("重量", "Inventor User Defined Properties") = value
+        End Set
     End Property
 
-    ReadOnly Property BeiZhu() As String
+    Property BeiZhu() As String
         Get
             Return Me.Invproperty("Comments", "Inventor Summary Information")
         End Get
+        Set(value As String)
+            Me.Invproperty("Comments", "Inventor Summary Information") = value
+        End Set
     End Property
 
-    ReadOnly Property LiaoHao() As String
+    Property LiaoHao() As String
         Get
             ' The first lookup key joins the 代号 and 名称 properties. The key built from 代号 alone is
             ' tried only when the first result is empty.
@@ -303,10 +318,10 @@ Public Class clsDocInfo
 
             Dim xmm = FormatMate(selectString)
             Dim RResul As String
-            RResul = GetData("http://192.168.1.211:8089/wlapi", xmm)
+            RResul = GetData(BomServerUrl & "/wlapi", xmm)
             RResul = GetLiaoHao(RResul)
             If RResul = "" Then
-                RResul = GetData("http://192.168.1.211:8089/wlapi", XLD)
+                RResul = GetData(BomServerUrl & "/wlapi", XLD)
                 RResul = GetLiaoHao(RResul)
                 Return RResul
             Else
@@ -314,12 +329,18 @@ Public Class clsDocInfo
             End If
 
         End Get
+        Set(value As String)
+            Me.Invproperty("物料编码", "Inventor User Defined Properties") = value
+        End Set
     End Property
 
-    ReadOnly Property Designer() As String
+    Property Designer() As String
         Get
             Return Me.Invproperty("Designer", "Design Tracking Properties")
         End Get
+        Set(value As String)
+            Me.Invproperty("Designer", "Design Tracking Properties") = value
+        End Set
     End Property
     ReadOnly Property Thumbnail() As System.Drawing.Image
         Get
@@ -328,7 +349,7 @@ Public Class clsDocInfo
                 IP = odoc.Thumbnail
                 ' Any failure reading or converting the thumbnail returns the built-in resource
                 ' image instead of throwing.
-                Return VB6.IPictureDispToImage(CType(IP, Object))
+                Return If(PictureConverter.IPictureDispToImage(IP), My.Resources.chinesepic)
             Catch ex As Exception
                 Return My.Resources.chinesepic
             End Try

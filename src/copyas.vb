@@ -27,7 +27,7 @@ Public Class copyas
         MultipleRadioButton.Visible = isAssembly
         '记住上一次所选择的位置
 
-        lastSelectedPath = Path.GetDirectoryName(workingdocument.FullFileName)
+        AddinGlobal.lastSelectedPath = Path.GetDirectoryName(workingdocument.FullFileName)
         ' The default new name is the current document's name, so copying without editing it hits
         ' the same-name check in Copy_file.
         Dim modelnametextboxinput As String = Path.GetFileNameWithoutExtension(workingdocument.FullDocumentName)
@@ -228,13 +228,13 @@ Public Class copyas
         Using folderBrowserDialog As New FolderBrowserDialog()
             folderBrowserDialog.Description = "选择一个文件夹"
             '记住上次所保存的位置
-            If Not String.IsNullOrEmpty(lastSelectedPath) Then
-                folderBrowserDialog.SelectedPath = lastSelectedPath
+            If Not String.IsNullOrEmpty(AddinGlobal.lastSelectedPath) Then
+                folderBrowserDialog.SelectedPath = AddinGlobal.lastSelectedPath
             End If
 
             If folderBrowserDialog.ShowDialog() = DialogResult.OK Then
                 TargetFolderPathTextBox.Text = folderBrowserDialog.SelectedPath
-                lastSelectedPath = folderBrowserDialog.SelectedPath
+                AddinGlobal.lastSelectedPath = folderBrowserDialog.SelectedPath
             End If
         End Using
     End Sub
@@ -374,13 +374,13 @@ Public Class copyas
         Using openFileDialog As New OpenFileDialog()
             openFileDialog.Filter = "Inventor Files (*.ipt;*.iam)|*.ipt;*.iam"
             ' 设置默认目录为上一次选择的文件所在的文件夹
-            openFileDialog.InitialDirectory = lastSelectedFileDirectory
+            openFileDialog.InitialDirectory = AddinGlobal.lastSelectedFileDirectory
 
             If openFileDialog.ShowDialog() = DialogResult.OK Then
                 ' 选择文件后更新文本框内容
                 ChoosedFileTextBox.Text = openFileDialog.FileName
                 ' 更新上一次选择的文件所在的文件夹
-                lastSelectedFileDirectory = Path.GetDirectoryName(openFileDialog.FileName)
+                AddinGlobal.lastSelectedFileDirectory = Path.GetDirectoryName(openFileDialog.FileName)
                 ' 禁用"复制当前文件"的复选框
                 CopyCurrentDocCheckBox.Checked = False
             End If

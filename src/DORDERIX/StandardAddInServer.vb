@@ -385,7 +385,7 @@ Namespace DORDERIX
 					If copyAsForm Is Nothing OrElse copyAsForm.IsDisposed Then
 						copyAsForm = New copyas()
 						' 使用自定义的IWin32Window类来创建包装器实例
-						copyAsForm.Show(New Global.SELNOTRA.DORDERIX.Globals.WindowWrapper(New IntPtr(g_inventorApplication.MainFrameHWND)))
+						copyAsForm.Show(New Global.SELNOTRA.Globals.WindowWrapper(New IntPtr(g_inventorApplication.MainFrameHWND)))
 					Else
 						copyAsForm.BringToFront()
 					End If
@@ -398,7 +398,7 @@ Namespace DORDERIX
 			'判断事件是否存在
 			If SheetMetal_Form Is Nothing OrElse SheetMetal_Form.IsDisposed Then
 				SheetMetal_Form = New SheetMetalForm()
-				SheetMetal_Form.Show(New Global.SELNOTRA.DORDERIX.Globals.WindowWrapper(New IntPtr(g_inventorApplication.MainFrameHWND)))
+				SheetMetal_Form.Show(New Global.SELNOTRA.Globals.WindowWrapper(New IntPtr(g_inventorApplication.MainFrameHWND)))
 			Else
 				SheetMetal_Form.BringToFront()
 			End If
@@ -423,7 +423,7 @@ Namespace DORDERIX
 		Private Sub aboutCmd_OnExecute(NameValues As NameValueMap) Handles aboutCmd.OnExecute
 			If About_Form Is Nothing OrElse About_Form.IsDisposed Then
 				About_Form = New about()
-				About_Form.Show(New Global.SELNOTRA.DORDERIX.Globals.WindowWrapper(New IntPtr(g_inventorApplication.MainFrameHWND)))
+				About_Form.Show(New Global.SELNOTRA.Globals.WindowWrapper(New IntPtr(g_inventorApplication.MainFrameHWND)))
 			Else
 				About_Form.BringToFront()
 			End If
