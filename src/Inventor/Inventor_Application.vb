@@ -12,7 +12,6 @@ Namespace Global.Inventor
   <DefaultMember("Type")> _
   <InterfaceType(ComInterfaceType.InterfaceIsIDispatch)> _
   <Guid("70109AA0-63C1-11D2-B78B-0060B0EC020B")> _
-  <TypeIdentifier()> _
   Public Interface Application
 
     ''' <summary>
@@ -83,6 +82,8 @@ Namespace Global.Inventor
 
     <DispId(&H3000209)> _
     ReadOnly Property ThemeManager As ThemeManager
+
+    ReadOnly Property FileOptions As FileOptions
   End Interface
 
   ''' <summary>
@@ -91,7 +92,6 @@ Namespace Global.Inventor
   <ComImport()> _
   <InterfaceType(ComInterfaceType.InterfaceIsIDispatch)> _
   <Guid("A0481EEA-2031-11D3-B78D-0060B0F159EF")> _
-  <TypeIdentifier()> _
   Public Interface ApplicationAddIns
     Inherits IEnumerable
     <DispId(0)> _
@@ -106,7 +106,6 @@ Namespace Global.Inventor
   <DefaultMember("Type")> _
   <InterfaceType(ComInterfaceType.InterfaceIsIDispatch)> _
   <Guid("E3571299-DB40-11D2-B783-0060B0F159EF")> _
-  <TypeIdentifier()> _
   Public Interface ApplicationAddInSite
     <DispId(0)> _
     ReadOnly Property Type As ObjectTypeEnum
@@ -122,7 +121,6 @@ Namespace Global.Inventor
   <ComImport()> _
   <Guid("E3571293-DB40-11D2-B783-0060B0F159EF")> _
   <InterfaceType(ComInterfaceType.InterfaceIsIDispatch)> _
-  <TypeIdentifier()> _
   Public Interface ApplicationAddInServer
 
     <DispId(&H3001201)> _
@@ -141,7 +139,6 @@ Namespace Global.Inventor
   <ComImport()> _
   <Guid("A0481EEB-2031-11D3-B78D-0060B0F159EF")> _
   <InterfaceType(ComInterfaceType.InterfaceIsIDispatch)> _
-  <TypeIdentifier()> _
   Public Interface ApplicationAddIn
 
     <DispId(&H3001113)> _
@@ -153,6 +150,5 @@ Namespace Global.Inventor
   ''' The scope GUID and full type name let this embedded delegate count as the same type as the
   ''' library's. HandlingCode is an out parameter.
   ''' </summary>
-  <TypeIdentifier("D98A091D-3A0F-4C3E-B36E-61F62068D488", "Inventor.ApplicationEventsSink_OnActivateDocumentEventHandler")> _
   Public Delegate Sub ApplicationEventsSink_OnActivateDocumentEventHandler(<[In], MarshalAs(UnmanagedType.Interface)> ByVal DocumentObject As _Document, <[In]> ByVal BeforeOrAfter As EventTimingEnum, <[In], MarshalAs(UnmanagedType.Interface)> ByVal Context As NameValueMap, <Out> ByRef HandlingCode As HandlingCodeEnum)
 End Namespace

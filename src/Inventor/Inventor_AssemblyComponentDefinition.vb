@@ -8,7 +8,6 @@ Namespace Global.Inventor
   <ComImport()> _
   <Guid("AA044AA1-D685-11D3-B7A0-0060B0F159EF")> _
   <InterfaceType(ComInterfaceType.InterfaceIsIDispatch)> _
-  <TypeIdentifier()> _
   Public Interface AssemblyComponentDefinition
 
     <DispId(&H4001134)> _
@@ -28,5 +27,12 @@ Namespace Global.Inventor
     ''' </summary>
     <DispId(&H600022B)> _
     Sub ClearAppearanceOverrides(<[In], [Optional], MarshalAs(UnmanagedType.Struct)> ByVal AppearanceOverrideObjects As Object)
+
+    ''' <summary>
+    ''' The same call with the optional argument left out (all overrides are cleared). Visual
+    ''' Basic does not treat the [Optional] attribute above as optional in source, so the call
+    ''' without an argument needs this form.
+    ''' </summary>
+    Sub ClearAppearanceOverrides()
   End Interface
 End Namespace
