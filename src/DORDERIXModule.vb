@@ -162,7 +162,7 @@ Public Module DORDERIXModule
 
     Public Sub ClearColor()
         Dim asmDoc As AssemblyDocument = g_inventorApplication.ActiveDocument
-        asmDoc.ComponentDefinition.ClearAppearanceOverrides()
+        asmDoc.ComponentDefinition.ClearAppearanceOverrides(Reflection.Missing.Value)
         g_inventorApplication.ActiveView.Update()
     End Sub
 #End Region

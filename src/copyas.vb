@@ -393,7 +393,6 @@ Public Class copyas
 
     Private Function Copy_file(sourcefilepath As String, newfilename As String, targetfolderpath As String) As String
         'Declare variables for source file path and fold path
-        Dim sourceFilePath As String = sourcefilepath
         Dim sourceFolderPath As String = Path.GetDirectoryName(sourceFilePath)
         Dim sourceFileNameWithoutExtension As String = Path.GetFileNameWithoutExtension(sourceFilePath)
         Dim sourceIdwPath As String = Path.Combine(sourceFolderPath, sourceFileNameWithoutExtension & ".idw")

@@ -28,11 +28,5 @@ Namespace Global.Inventor
     <DispId(&H600022B)> _
     Sub ClearAppearanceOverrides(<[In], [Optional], MarshalAs(UnmanagedType.Struct)> ByVal AppearanceOverrideObjects As Object)
 
-    ''' <summary>
-    ''' The same call with the optional argument left out (all overrides are cleared). Visual
-    ''' Basic does not treat the [Optional] attribute above as optional in source, so the call
-    ''' without an argument needs this form.
-    ''' </summary>
-    Sub ClearAppearanceOverrides()
   End Interface
 End Namespace

@@ -1,0 +1,74 @@
+Imports System.Threading
+
+' Test helpers: Mono's WinForms wants one UI thread, so test bodies run on one long-lived thread
+' with a message loop; modal message boxes are answered from that thread.
+Public Module Ui
+    Private context As SynchronizationContext
+    Private ReadOnly uiThread As Thread = StartUiThread()
+
+    Private Function StartUiThread() As Thread
+        Dim ready As New ManualResetEvent(False)
+        Dim thread As New Thread(Sub()
+                                     context = New WindowsFormsSynchronizationContext()
+                                     SynchronizationContext.SetSynchronizationContext(context)
+                                     ready.Set()
+                                     Application.Run()
+                                 End Sub)
+        thread.IsBackground = True
+        thread.SetApartmentState(ApartmentState.STA)
+        thread.Start()
+        ready.WaitOne()
+        Return thread
+    End Function
+
+    ''' <summary>Runs body on the UI thread and waits for it, rethrowing what it throws.</summary>
+    Public Sub Run(body As Action)
+        Dim failure As Exception = Nothing
+        Dim done As New ManualResetEvent(False)
+        context.Post(Sub()
+                         Try
+                             body()
+                         Catch ex As Exception
+                             failure = ex
+                         Finally
+                             done.Set()
+                         End Try
+                     End Sub, Nothing)
+        If Not done.WaitOne(TimeSpan.FromMinutes(2)) Then Throw New TimeoutException("UI thread")
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
+
+    ''' <summary>Pumps messages until the condition holds (or times out).</summary>
+    Public Function WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 20) As Boolean
+        Dim until = DateTime.Now.AddSeconds(seconds)
+        Do Until condition()
+            If DateTime.Now > until Then Return False
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Loop
+        Return True
+    End Function
+
+    ''' <summary>Texts of the message boxes answered while action ran; each is answered with the next of answers (the last repeats).</summary>
+    Public Function Answering(action As Action, ParamArray answers As DialogResult()) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim timer As New System.Windows.Forms.Timer With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                       If f.Modal AndAlso f.GetType().Name = "MessageBoxForm" Then
+                                           Dim field = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                           texts.Add(CStr(field.GetValue(f)))
+                                           f.DialogResult = If(answers.Length = 0, DialogResult.OK, answers(Math.Min(texts.Count, answers.Length) - 1))
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+        Try
+            action()
+        Finally
+            timer.Stop()
+            timer.Dispose()
+        End Try
+        Return texts
+    End Function
+End Module
