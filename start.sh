@@ -11,7 +11,9 @@ data=$(mktemp -d)
 cp -r stubs/Servers/data/. "$data"
 mono stubs/Servers/bin/Debug/net48/Servers.exe "$port" "$data" >"$data/servers.log" 2>&1 &
 servers=$!
-trap 'kill $servers 2>/dev/null; rm -rf "$data"' EXIT
+app=
+trap 'kill $app $servers 2>/dev/null; rm -rf "$data"' EXIT
+trap 'exit 130' INT TERM
 for _ in $(seq 50); do
   (exec 3<>"/dev/tcp/127.0.0.1/$port") 2>/dev/null && break
   kill -0 $servers 2>/dev/null || { cat "$data/servers.log" >&2; exit 1; }
@@ -23,4 +25,6 @@ export SELNOTRA_BOM_SERVER="http://127.0.0.1:$port"
 export SELNOTRA_PORTAL="http://127.0.0.1:$port"
 export SELNOTRA_VAULT_SERVER="127.0.0.1:$port"
 export MONO_IOMAP=all PATH="$PWD/stubs/Explorer:$PATH"
-mono stubs/Inventor/App/bin/Debug/net48/InventorStandIn.exe "$@"
+mono stubs/Inventor/App/bin/Debug/net48/InventorStandIn.exe "$@" &
+app=$!
+wait $app
