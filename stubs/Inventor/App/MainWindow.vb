@@ -91,6 +91,7 @@ Namespace StandIn
       Dim b = RibbonButtons.FirstOrDefault(Function(x) x.Text = displayName)
       If b Is Nothing Then Throw New ArgumentException("No button " & displayName & " on the " & RibbonName & " ribbon")
       CType(b.Tag, ButtonDef).Execute()
+      RefreshView()
     End Sub
 
     Public ReadOnly Property DocumentNames As IList(Of String)
@@ -131,6 +132,7 @@ Namespace StandIn
 
     ''' <summary>What View.Update does: the object list and the window are drawn again.</summary>
     Public Sub RefreshView()
+      If IsDisposed Then Return
       RefreshObjects()
       If IsHandleCreated Then Refresh()
     End Sub
@@ -160,7 +162,10 @@ Namespace StandIn
           For Each cc In rp.Controls
             For Each def In cc.Definitions.Where(Function(d) Not d.Deleted)
               Dim b As New Button With {.Text = def.DisplayName, .Tag = def, .AutoSize = True}
-              AddHandler b.Click, Sub(s, e) Guard(AddressOf CType(CType(s, Button).Tag, ButtonDef).Execute)
+              AddHandler b.Click, Sub(s, e)
+                                    Guard(AddressOf CType(CType(s, Button).Tag, ButtonDef).Execute)
+                                    RefreshView()
+                                  End Sub
               RibbonBar.Controls.Add(b)
             Next
           Next
