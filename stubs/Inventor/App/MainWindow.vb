@@ -10,6 +10,9 @@ Namespace StandIn
     Public ReadOnly RibbonBar As New FlowLayoutPanel With {.Dock = DockStyle.Top, .AutoSize = True, .WrapContents = True, .Padding = New Padding(4)}
     Public ReadOnly DocumentList As New ListBox With {.Dock = DockStyle.Fill, .IntegralHeight = False}
     Public ReadOnly ObjectList As New ListBox With {.Dock = DockStyle.Fill, .IntegralHeight = False, .SelectionMode = SelectionMode.MultiExtended}
+    ''' <summary>Open… asks with a file dialog (Host.FileAnswers answers it in a test); Close closes the active document.</summary>
+    Public ReadOnly OpenButton As New Button With {.Text = "Open…", .AutoSize = True}
+    Public ReadOnly CloseButton As New Button With {.Text = "Close", .AutoSize = True}
     Public ReadOnly StatusLabel As New ToolStripStatusLabel With {.Spring = True, .TextAlign = ContentAlignment.MiddleLeft}
     Private ReadOnly _objectsTitle As New Label With {.Dock = DockStyle.Top, .Height = 20}
     Private ReadOnly _docks As New Panel With {.Dock = DockStyle.Fill}
@@ -26,12 +29,10 @@ Namespace StandIn
       Dim status As New StatusStrip()
       status.Items.Add(StatusLabel)
 
-      Dim open As New Button With {.Text = "Open…", .AutoSize = True}
-      Dim close As New Button With {.Text = "Close", .AutoSize = True}
-      AddHandler open.Click, AddressOf OpenClicked
-      AddHandler close.Click, Sub() If _app.Docs.Active IsNot Nothing Then Guard(Sub() _app.Docs.CloseDocument(_app.Docs.Active))
+      AddHandler OpenButton.Click, AddressOf OpenClicked
+      AddHandler CloseButton.Click, Sub() If _app.Docs.Active IsNot Nothing Then Guard(Sub() _app.Docs.CloseDocument(_app.Docs.Active))
       Dim docButtons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .AutoSize = True}
-      docButtons.Controls.AddRange({open, close})
+      docButtons.Controls.AddRange({OpenButton, CloseButton})
       Dim docs As New GroupBox With {.Text = "Documents", .Dock = DockStyle.Left, .Width = 260}
       docs.Controls.AddRange({DocumentList, docButtons})
       Dim objects As New GroupBox With {.Text = "Objects", .Dock = DockStyle.Fill}
@@ -245,9 +246,9 @@ Namespace StandIn
     End Sub
 
     Private Sub OpenClicked(sender As Object, e As EventArgs)
-      Using d As New OpenFileDialog With {.Filter = "Documents (*.ipt;*.iam;*.idw)|*.ipt;*.iam;*.idw|All files (*.*)|*.*"}
-        If d.ShowDialog(Me) = DialogResult.OK Then Guard(Sub() _app.Docs.Open(d.FileName, True))
-      End Using
+      Dim d As New FileDlg(_app) With {.Filter = "Documents (*.ipt;*.iam;*.idw)|*.ipt;*.iam;*.idw|All files (*.*)|*.*", .DialogTitle = "Open"}
+      d.ShowOpen()
+      If d.FileName <> "" Then Guard(Sub() _app.Docs.Open(d.FileName, True))
     End Sub
 
     ''' <summary>Runs what a person's action starts; a failure goes to the status line, as the program reports it.</summary>
