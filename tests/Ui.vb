@@ -4,9 +4,10 @@ Imports System.Threading
 ' with a message loop; modal message boxes are answered from that thread.
 Public Module Ui
     Private context As SynchronizationContext
-    Private ReadOnly uiThread As Thread = StartUiThread()
 
-    Private Function StartUiThread() As Thread
+    ' Started on first use, not from the type initializer: the new thread sets a field of this module.
+    Private Sub StartUiThread()
+        If context IsNot Nothing Then Return
         Dim ready As New ManualResetEvent(False)
         Dim thread As New Thread(Sub()
                                      context = New WindowsFormsSynchronizationContext()
@@ -18,13 +19,13 @@ Public Module Ui
         thread.SetApartmentState(ApartmentState.STA)
         thread.Start()
         ready.WaitOne()
-        Return thread
-    End Function
+    End Sub
 
     ''' <summary>Runs body on the UI thread and waits for it, rethrowing what it throws.</summary>
     Public Sub Run(body As Action)
         Dim failure As Exception = Nothing
         Dim done As New ManualResetEvent(False)
+        StartUiThread()
         context.Post(Sub()
                          Try
                              body()
