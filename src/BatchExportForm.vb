@@ -593,7 +593,7 @@ Public Class BatchExportForm
                        Not _dgv.CurrentRow.Visible Then
             Return
         End If
-        Dim selectedFilePath As String = _dgv.CurrentRow.Cells("FilePath").Value.ToString()
+        Dim selectedFilePath As String = Convert.ToString(_dgv.CurrentRow.Cells("FilePath").Value)
         ' Only first-level occurrences are searched, so rows found only in deeper levels select
         ' nothing. The first match wins.
         For Each compOcc As Inventor.ComponentOccurrence In _asmDoc.ComponentDefinition.Occurrences

@@ -79,7 +79,7 @@ Namespace StandIn
     Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
       Return docs.ToList().GetEnumerator()
     End Function
-    ''' <summary>A new unsaved document holding a copy of the template's content.</summary>
+    ''' <summary>A new unsaved document holding a copy of the template's content; without one, an empty document (a drawing with one sheet).</summary>
     Public Function Add(DocumentType As DocumentTypeEnum, Optional TemplateFileName As String = "", Optional CreateVisible As Boolean = True) As Document Implements Documents.Add
       Dim d As StandInDocument
       Dim tpl = If(String.IsNullOrEmpty(TemplateFileName), "", Norm(TemplateFileName))
@@ -94,7 +94,8 @@ Namespace StandIn
         d = StandInDocument.Create(Me, If(DocumentType = DocumentTypeEnum.kAssemblyDocumentObject, "assembly", If(DocumentType = DocumentTypeEnum.kDrawingDocumentObject, "drawing", "part")))
         d.BaseDir = IO.Directory.GetCurrentDirectory()
         docs.Add(d)
-        d.ReadXml(New XElement(d.RootName))
+        ' The default drawing template gives one sheet (A3).
+        d.ReadXml(If(d.RootName = "drawing", XElement.Parse("<drawing><sheet name=""图纸:1"" width=""42"" height=""29.7""/></drawing>"), New XElement(d.RootName)))
       End If
       newCount += 1
       d.Path = ""
