@@ -124,4 +124,134 @@ Public Class BatchTests
                     End Sub)
     End Sub
 
+    ''' <summary>Starts the stand-in on the sample assembly (after a drawing of ZB-001 is added) and shows the file manager at the tab.</summary>
+    Private Shared Sub WithFileManager(tabText As String, body As Action(Of String, DORDERIX.FileManagerForm, Control), Optional absolute As Boolean = False)
+        Dim folder = Cad.Samples()
+        Drawing(folder, "ZB-001 底板.idw", "ZB-001 底板.ipt")
+        For Each name In If(absolute, {"ZB-100 机架.iam", "ZB-100 机架.idw"}, {})
+            ' References by full path, as a copy made outside the program keeps them.
+            Dim file = Path.Combine(folder, name)
+            System.IO.File.WriteAllText(file, System.IO.File.ReadAllText(file).Replace("file=""", "file=""" & folder & "/").Replace("model=""", "model=""" & folder & "/"))
+        Next
+        Cad.WithCad({Path.Combine(folder, "ZB-100 机架.iam")},
+                    Sub(app)
+                        Using form As New DORDERIX.FileManagerForm(app)
+                            form.Show()
+                            Dim tab = CType(Ctl(form, tabText), TabPage)
+                            CType(Field(form, "_tabs"), TabControl).SelectedTab = tab
+                            Click(tab, "扫描装配体")
+                            body(folder, form, tab)
+                        End Using
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub File_manager_renames_a_part_with_its_drawing_and_repoints_the_assembly()
+        WithFileManager("批量重命名",
+            Sub(folder, form, tab)
+                Dim grid = CType(Field(form, "_renameGrid"), DataGridView)
+                Assert.Equal({"ZB-001 底板", "ZB-002 立柱", "ZB-010 支架"}, Column(grid, "OldName"))
+                Click(tab, "按属性生成新文件名")
+                Assert.Equal({"底板", "立柱", "支架"}, Column(grid, "NewName"))
+                grid.Rows(0).Cells("NewName").Value = "ZB-011 底板"
+                grid.Rows(1).Cells("Select").Value = False
+                grid.Rows(2).Cells("Select").Value = False
+                Click(tab, "执行无损重命名")
+                Assert.Equal("完成", grid.Rows(0).Cells("Status").Value)
+                Assert.Contains("file=""ZB-011 底板.ipt""", System.IO.File.ReadAllText(Path.Combine(folder, "ZB-100 机架.iam")))
+                Assert.Contains("model=""ZB-011 底板.ipt""", System.IO.File.ReadAllText(Path.Combine(folder, "ZB-011 底板.idw")))
+                Assert.Contains("model=""ZB-001 底板.ipt""", System.IO.File.ReadAllText(Path.Combine(folder, "ZB-001 底板.idw")))
+                Assert.True(System.IO.File.Exists(Path.Combine(folder, "ZB-011 底板.ipt")))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub File_manager_copies_and_replaces_then_replaces_in_batch()
+        WithFileManager("复制/批量替换",
+            Sub(folder, form, tab)
+                Dim grid = CType(Field(form, "_replaceGrid"), DataGridView)
+                Dim iam = Path.Combine(folder, "ZB-100 机架.iam")
+                grid.Rows(0).Cells("Select").Value = True
+                grid.Rows(0).Cells("NewName").Value = "ZB-003 底板"
+                Click(tab, "复制为新文件并替换")
+                Assert.Equal("复制并替换完成", grid.Rows(0).Cells("Status").Value)
+                Assert.Contains("file=""ZB-003 底板.ipt""", System.IO.File.ReadAllText(iam))
+                Assert.Contains("model=""ZB-003 底板.ipt""", System.IO.File.ReadAllText(Path.Combine(folder, "ZB-003 底板.idw")))
+                Click(tab, "扫描装配体")
+                Assert.Equal({"ZB-002 立柱", "ZB-003 底板", "ZB-010 支架"}, Column(grid, "OldName"))
+                grid.Rows(1).Cells("Select").Value = True
+                grid.Rows(1).Cells("ReplacementPath").Value = Path.Combine(folder, "ZB-001 底板.ipt")
+                grid.Rows(2).Cells("Select").Value = True
+                Click(tab, "批量替换")
+                Assert.Equal({"", "替换完成", "跳过：替换文件无效"}, Column(grid, "Status"))
+                Dim text = System.IO.File.ReadAllText(iam)
+                Assert.Contains("file=""ZB-001 底板.ipt""", text)
+                Assert.DoesNotContain("ZB-003", text)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub File_manager_fills_properties_from_file_names_with_the_drawings()
+        WithFileManager("iProperty同步",
+            Sub(folder, form, tab)
+                Dim grid = CType(Field(form, "_propertyGrid"), DataGridView)
+                Assert.Equal({"ZB-001", "ZB-002", "ZB-010", "ZB-100"}, Column(grid, "PartNumber"))
+                Assert.Equal({"底板", "立柱", "支架", "机架"}, Column(grid, "Description"))
+                grid.Rows(3).Cells("Description").Value = "机架总成"
+                Click(tab, "按文件名回填属性")
+                Assert.Equal({"完成", "完成", "完成", "完成"}, Column(grid, "Status"))
+                For Each name In {"ZB-100 机架.iam", "ZB-100 机架.idw"}
+                    Dim text = System.IO.File.ReadAllText(Path.Combine(folder, name))
+                    Assert.Contains("<property name=""Part Number"" value=""ZB-100"" />", text)
+                    Assert.Contains("<property name=""名称"" value=""机架总成"" />", text)
+                Next
+                Assert.Contains("<property name=""Description"" value=""底板"" />", System.IO.File.ReadAllText(Path.Combine(folder, "ZB-001 底板.idw")))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub File_manager_packs_models_and_drawings_under_unique_names()
+        WithFileManager("完整打包",
+            Sub(folder, form, tab)
+                Dim pack = Path.Combine(folder, "ZB-100 机架_Pack")
+                Assert.Equal(pack, CType(Field(form, "_packFolderText"), TextBox).Text)
+                Assert.Equal({"打包完成。" & vbCrLf & pack}, Ui.Answering(Sub() Click(tab, "开始打包")))
+                Assert.Equal({"ZB-001 底板.idw", "ZB-001 底板.ipt", "ZB-002 立柱.ipt", "ZB-010 支架.iam", "ZB-100 机架.iam", "ZB-100 机架.idw"},
+                             System.IO.Directory.GetFiles(pack).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal))
+                Assert.Contains("model=""ZB-100 机架.iam""", System.IO.File.ReadAllText(Path.Combine(pack, "ZB-100 机架.idw")))
+                Assert.Contains("file=""ZB-010 支架.iam""", System.IO.File.ReadAllText(Path.Combine(pack, "ZB-100 机架.iam")))
+                Ui.Answering(Sub() Click(tab, "开始打包"))
+                Assert.Equal(Path.Combine(pack, "ZB-100 机架_2.iam"), CType(Field(form, "_packGrid"), DataGridView).Rows(3).Cells("Target").Value)
+                Assert.Contains("file=""ZB-001 底板_2.ipt""", System.IO.File.ReadAllText(Path.Combine(pack, "ZB-100 机架_2.iam")))
+            End Sub, absolute:=True)
+    End Sub
+
+    <Fact>
+    Public Sub File_manager_refuses_without_an_assembly_a_selection_or_free_targets()
+        Cad.WithCad({}, Sub(app)
+                            Using form As New DORDERIX.FileManagerForm(app)
+                                form.Show()
+                                Assert.Equal({"请先打开装配体文档。"}, Ui.Answering(Sub() Click(form, "扫描装配体")))
+                            End Using
+                        End Sub)
+        WithFileManager("批量重命名",
+            Sub(folder, form, tab)
+                Dim grid = CType(Field(form, "_renameGrid"), DataGridView)
+                For Each r As DataGridViewRow In grid.Rows
+                    r.Cells("Select").Value = False
+                Next
+                Assert.Equal({"没有需要重命名的选中行。"}, Ui.Answering(Sub() Click(tab, "执行无损重命名")))
+                grid.Rows(0).Cells("Select").Value = True
+                grid.Rows(0).Cells("NewName").Value = "ZB-002 立柱"
+                Assert.Equal({"目标文件已存在：" & Path.Combine(folder, "ZB-002 立柱.ipt")}, Ui.Answering(Sub() Click(tab, "执行无损重命名")))
+                grid.Rows(1).Cells("Select").Value = True
+                grid.Rows(0).Cells("NewName").Value = "X"
+                grid.Rows(1).Cells("NewName").Value = "X"
+                Assert.Equal({"目标文件名重复：" & Path.Combine(folder, "X.ipt")}, Ui.Answering(Sub() Click(tab, "执行无损重命名")))
+                Assert.False(System.IO.File.Exists(Path.Combine(folder, "X.ipt")))
+                StandIn.Host.App.Documents.Open(Path.Combine(folder, "ZB-100 机架.idw"), True)
+                Assert.Equal({"当前活动文档不是装配体。"}, Ui.Answering(Sub() Click(tab, "扫描装配体")))
+            End Sub)
+    End Sub
+
 End Class
