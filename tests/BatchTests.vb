@@ -254,4 +254,63 @@ Public Class BatchTests
             End Sub)
     End Sub
 
+    ''' <summary>An .xlsx made through the Excel stand-in: one sheet with these rows from row 1.</summary>
+    Private Shared Function Xlsx(folder As String, ParamArray rows As String()()) As String
+        Dim file = Path.Combine(folder, "bom.xlsx")
+        Dim book = New Microsoft.Office.Interop.Excel.ApplicationClass().Workbooks.Add()
+        For r = 0 To rows.Length - 1
+            For c = 0 To rows(r).Length - 1
+                book.ActiveSheet.Cells(r + 1, c + 1).Value = rows(r)(c)
+            Next
+        Next
+        book.SaveAs(file)
+        book.Close(False)
+        Return file
+    End Function
+
+    Private Shared Function Import(form As DORDERIX.BomExcelImportForm, file As String) As List(Of String)
+        CType(Field(form, "txtExcelPath"), TextBox).Text = file
+        Return Ui.Answering(Sub() Click(form, "填写数据"))
+    End Function
+
+    <Fact>
+    Public Sub Bom_import_fills_matching_documents_from_excel_and_the_template()
+        Dim folder = Cad.Samples()
+        Dim file = Xlsx(folder, {"BOM"}, {"PART NUMBER", "DESCRIPTION", "THICKNESS" & vbLf & "& MATERIAL"},
+                        {" zb-001 底板", "底板A", "t3/304"}, {"ZB-002 立柱", "立柱A", "45"}, {"ZB-999", "无", "无"})
+        Cad.WithCad({Path.Combine(folder, "ZB-100 机架.iam")},
+                    Sub(app)
+                        Using form As New DORDERIX.BomExcelImportForm()
+                            form.Show()
+                            Dim summary = Import(form, file).Single()
+                            Assert.StartsWith(String.Join(Environment.NewLine, {"导入完成", "Excel 有效零件号: 3", "Inventor 文档数量: 4", "成功匹配并写入: 2", "Excel 未找到: 2", "失败: 0", "BOM 模板: 已导入", "", "未匹配代号:", " - ZB-100 机架", " - ZB-010 支架"}), summary)
+                            Assert.Equal(summary, CType(Field(form, "txtResult"), TextBox).Text)
+                            Assert.Contains("BOM 模板: 当前 BOM 已符合要求", Import(form, file).Single())
+                        End Using
+                    End Sub)
+        Dim part = System.IO.File.ReadAllText(Path.Combine(folder, "ZB-001 底板.ipt"))
+        Assert.Contains("<property name=""名称"" value=""底板A"" />", part)
+        Assert.Contains("<property name=""规格材料"" value=""t3/304"" />", part)
+        Assert.Contains("<property name=""代号"" value=""ZB-001 底板"" />", part)
+        Assert.Contains("<property name=""名称"" value="""" />", System.IO.File.ReadAllText(Path.Combine(folder, "ZB-010 支架.iam")))
+        Assert.Contains("<bomcolumn caption=""规格材料"" />", System.IO.File.ReadAllText(Path.Combine(folder, "ZB-100 机架.iam")))
+    End Sub
+
+    <Fact>
+    Public Sub Bom_import_refuses_without_an_assembly_a_file_or_the_headers()
+        Dim folder = Cad.Samples()
+        Dim noHeaders = Xlsx(folder, {"PART NUMBER", "DESCRIPTION"}, {"ZB-001 底板", "底板A"})
+        Cad.WithCad({}, Sub(app)
+                            Using form As New DORDERIX.BomExcelImportForm()
+                                form.Show()
+                                Assert.Equal({"请先打开装配体文件。"}, Import(form, noHeaders))
+                                app.Documents.Open(Path.Combine(folder, "ZB-001 底板.ipt"), True)
+                                Assert.Equal({"当前文件不是装配体，请打开 .iam 后再执行。"}, Import(form, noHeaders))
+                                app.Documents.Open(Path.Combine(folder, "ZB-100 机架.iam"), True)
+                                Assert.Equal({"请选择有效的 Excel 文件。"}, Import(form, Path.Combine(folder, "none.xlsx")))
+                                Assert.Equal({"Excel 表中找不到必要表头: PART NUMBER, DESCRIPTION, THICKNESS & MATERIAL"}, Import(form, noHeaders))
+                            End Using
+                        End Sub)
+    End Sub
+
 End Class
