@@ -18,6 +18,11 @@ Public Class ModuleTests
 
     <Fact>
     Public Sub SwitchTheme_paints_dark_and_puts_the_original_colours_back()
+        Ui.Run(AddressOf SwitchTheme)
+    End Sub
+
+    ' On the UI thread: a form made on another thread stops Mono's message loop for later tests.
+    Private Sub SwitchTheme()
         Using form As New Form, box As New TextBox, button As New Button, label As New Label
             form.Controls.AddRange({box, button, label})
             Dim before = {form.BackColor, form.ForeColor, box.BackColor, button.BackColor, label.BackColor}
