@@ -206,6 +206,7 @@ Partial Public Class DORDERIXForm
         BeginInvoke(New MethodInvoker(Sub()
                                           Dim vjustselectedobj As Object
                                           vjustselectedobj = JustSelectedEntities.Item(1)
+                                          one_is_selected = True
                                       End Sub))
     End Sub
 
