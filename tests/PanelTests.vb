@@ -33,22 +33,22 @@ Public Class PanelTests
     Public Sub Ti_fills_the_boxes_from_a_part()
         Dim p = Save(Cad.Samples(), "P-7  轴套.ipt", "<part material=""45"" mass=""2.3456""><properties set=""Inventor Summary Information""><property name=""Comments"" value=""镀锌""/></properties><material name=""45""/></part>")
         Cad.WithCad({p}, Sub(app)
-                             Assert.Empty(Click("Ti_Button"))
-                             Assert.Equal({"P-7", "轴套", "45", "45", "2.35", app.UserName, "镀锌", "...请尝试提取..."}, Boxes())
-                         End Sub)
+            Assert.Empty(Click("Ti_Button"))
+            Assert.Equal({"P-7", "轴套", "45", "45", "2.35", app.UserName, "镀锌", "...请尝试提取..."}, Boxes())
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub Ti_follows_the_selection_in_assemblies_and_drawings()
         Dim f = Cad.Samples()
-        Cad.WithCad({}, Sub(app) Assert.Equal({"请打开文档"}, Click("Ti_Button")))
+        Cad.WithCad({}, Sub(app) Assert.Equal({"请打开文档", "请打开文档"}, Click("Ti_Button").Concat(Click("Write_Button"))))
         Cad.WithCad({Path.Combine(f, "ZB-100 机架.idw")}, Sub(app)
             Dim read = Function(doc As String, sel As String) As String
-            Window.ActivateDocument(doc)
-            If sel Is Nothing Then Window.SelectObjects() Else Window.SelectObjects(sel)
-            Fill("", "", "", "", "", "", "", "")
-            Click("Ti_Button")
-            Return String.Join("|", Boxes().Take(5))
+                Window.ActivateDocument(doc)
+                If sel Is Nothing Then Window.SelectObjects() Else Window.SelectObjects(sel)
+                Fill("", "", "", "", "", "", "", "")
+                Click("Ti_Button")
+                Return String.Join("|", Boxes().Take(5))
             End Function
             Assert.Equal("ZB-100|机架|组件|组件|4.45", read("ZB-100 机架.idw", Nothing))
             Assert.Equal("ZB-001|底板|Q235B|t2/Q235B|1.25", read("ZB-100 机架.idw", "球标 1 → ZB-001 底板.ipt"))
@@ -56,7 +56,7 @@ Public Class PanelTests
             Assert.Equal("ZB-100|机架|组件|组件|4.45", read("ZB-100 机架.iam", Nothing))
             Assert.Equal("ZB-010|支架|组件|组件|1.6", read("ZB-100 机架.iam", "ZB-010 支架:2"))
             Assert.Equal("ZB-002|立柱|45|45|0.8", read("ZB-100 机架.iam", "ZB-010 支架:1/ZB-002 立柱:2"))
-            End Sub)
+        End Sub)
     End Sub
 
     <Fact>
@@ -67,54 +67,54 @@ Public Class PanelTests
         Dim weld = Save(f, "W-1 焊架.iam", "<assembly subtype=""{28EC8354-9024-440F-A8A2-0E0E55D635B0}""><occurrence file=""ZB-002 立柱.ipt""/></assembly>")
         Dim bare = Save(f, "D-1 空图.idw", "<drawing><sheet name=""图纸:1"" width=""42"" height=""29.7""/></drawing>")
         Cad.WithCad({}, Sub(app)
-                            Dim info = Function(file As String) New clsDocInfo With {.odoc = app.Docs.Open(Path.Combine(f, file), False)}
-                            Dim rule = Function(file As String) As String
-            Dim i = info(file)
-            Return String.Join("|", i.DaiHao, i.MingCheng, i.Cailiao, i.BiaoZhu, i.Mass)
-                                       End Function
-                            Assert.Equal("A-1|长|304|t1.5/304|0", rule(runs))
-                            Assert.Equal("|无空格|45|45|0", rule(plain))
-                            Assert.Equal("ZB-001|底板|Q235B|t2/Q235B|1.25", rule("ZB-001 底板.ipt"))
-                            Assert.Equal("W-1|焊架|焊接件|焊接件|0.8", rule(weld))
-                            Assert.Equal("ZB-100|机架|组件|组件|4.45", rule("ZB-100 机架.iam"))
-                            Assert.Equal("ZB-100|机架|||4.45", rule("ZB-100 机架.idw"))
-                            Assert.Equal("暂无重量", info(bare).Mass)
-                            Assert.Equal("0", New clsDocInfo().Mass)
-                            ' Comments, Designer and 物料编码 (by 代号+名称, else by 代号 alone, else none)
-                            Dim part = info("ZB-002 立柱.ipt")
-                            Assert.Equal("调质", part.BeiZhu)
-                            part.Designer = "张三"
-                            Assert.Equal("张三", part.Designer)
-                            Assert.Equal("100201", part.LiaoHao)
-                            Assert.Equal("100200", info("ZB-001 底板.ipt").LiaoHao)
-                            Assert.Equal("", info(plain).LiaoHao)
-                            Assert.Equal("...请尝试提取...", info(plain)("物料编码", "Inventor User Defined Properties"))
-                            ' 材料 is set only from the part's material library
-                            Assert.Equal({"材料库中无名为：不锈钢的材料，请先添加该材料"}, Ui.Answering(Sub() part.Cailiao = "不锈钢"))
-                            part.Cailiao = "Q235B"
-                            Assert.Equal("Q235B", part.Cailiao)
-                        End Sub)
+            Dim info = Function(file As String) New clsDocInfo With {.odoc = app.Docs.Open(Path.Combine(f, file), False)}
+            Dim rule = Function(file As String) As String
+                Dim i = info(file)
+                Return String.Join("|", i.DaiHao, i.MingCheng, i.Cailiao, i.BiaoZhu, i.Mass)
+            End Function
+            Assert.Equal("A-1|长|304|t1.5/304|0", rule(runs))
+            Assert.Equal("|无空格|45|45|0", rule(plain))
+            Assert.Equal("ZB-001|底板|Q235B|t2/Q235B|1.25", rule("ZB-001 底板.ipt"))
+            Assert.Equal("W-1|焊架|焊接件|焊接件|0.8", rule(weld))
+            Assert.Equal("ZB-100|机架|组件|组件|4.45", rule("ZB-100 机架.iam"))
+            Assert.Equal("ZB-100|机架|||4.45", rule("ZB-100 机架.idw"))
+            Assert.Equal("暂无重量", info(bare).Mass)
+            Assert.Equal("0", New clsDocInfo().Mass)
+            ' Comments, Designer and 物料编码 (by 代号+名称, else by 代号 alone, else none)
+            Dim part = info("ZB-002 立柱.ipt")
+            Assert.Equal("调质", part.BeiZhu)
+            part.Designer = "张三"
+            Assert.Equal("张三", part.Designer)
+            Assert.Equal("100201", part.LiaoHao)
+            Assert.Equal("100200", info("ZB-001 底板.ipt").LiaoHao)
+            Assert.Equal("", info(plain).LiaoHao)
+            Assert.Equal("...请尝试提取...", info(plain)("物料编码", "Inventor User Defined Properties"))
+            ' 材料 is set only from the part's material library
+            Assert.Equal({"材料库中无名为：不锈钢的材料，请先添加该材料"}, Ui.Answering(Sub() part.Cailiao = "不锈钢"))
+            part.Cailiao = "Q235B"
+            Assert.Equal("Q235B", part.Cailiao)
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub Write_puts_the_boxes_in_the_part_and_they_stay_after_saving()
         Dim p = Save(Cad.Samples(), "P-7 轴套.ipt", "<part material=""45"" mass=""2.3456""><material name=""45""/><material name=""40Cr""/></part>")
         Cad.WithCad({p}, Sub(app)
-                             Click("Ti_Button")
-                             Ctl("CailiaoTextBox").Text = "40Cr"
-                             Ctl("BiaozhuTextBox").Text = "40Cr 调质"
-                             Ctl("BeizhuTextBox").Text = "发黑"
-                             Ctl("LiaoHaoTextBox").Text = "100300"
-                             Assert.Equal({Ask & "P-7 轴套"}, Click("Write_Button", DialogResult.Yes))
-                             app.ActiveDocument.Save()
-                             Dim box = Function(n As String) Ctl(n).ForeColor
-                             Assert.Equal({Color.Green, Color.Green, Color.Green, Color.Green, Color.Black}, {box("DaihaoTextBox"), box("MingchengTextBox"), box("ZhongliangTextBox"), box("ShejiTextBox"), box("BiaozhuTextBox")})
-                             Ctl("DaihaoTextBox").Text = "P-8"
-                             Ctl("BiaozhuTextBox").Text = "45"
-                             Click("Write_Button", DialogResult.Yes)
-                             Assert.Equal({Color.Red, Color.Red}, {box("DaihaoTextBox"), box("BiaozhuTextBox")})
-                             Assert.Equal({Ask & "P-7 轴套"}, Click("Write_Button", DialogResult.No))
-                         End Sub)
+            Click("Ti_Button")
+            Ctl("CailiaoTextBox").Text = "40Cr"
+            Ctl("BiaozhuTextBox").Text = "40Cr 调质"
+            Ctl("BeizhuTextBox").Text = "发黑"
+            Ctl("LiaoHaoTextBox").Text = "100300"
+            Assert.Equal({Ask & "P-7 轴套"}, Click("Write_Button", DialogResult.Yes))
+            app.ActiveDocument.Save()
+            Dim box = Function(n As String) Ctl(n).ForeColor
+                Assert.Equal({Color.Green, Color.Green, Color.Green, Color.Green, Color.Black}, {box("DaihaoTextBox"), box("MingchengTextBox"), box("ZhongliangTextBox"), box("ShejiTextBox"), box("BiaozhuTextBox")})
+                Ctl("DaihaoTextBox").Text = "P-8"
+                Ctl("BiaozhuTextBox").Text = "45"
+                Click("Write_Button", DialogResult.Yes)
+                Assert.Equal({Color.Red, Color.Red}, {box("DaihaoTextBox"), box("BiaozhuTextBox")})
+                Assert.Equal({Ask & "P-7 轴套"}, Click("Write_Button", DialogResult.No))
+        End Sub)
         Dim x = XDocument.Load(p).Root
         Dim saved = x.Descendants("property").ToDictionary(Function(e) e.@name, Function(e) e.@value)
         Assert.Equal("40Cr", x.@material)
@@ -126,11 +126,11 @@ Public Class PanelTests
         Dim f = Cad.Samples()
         Cad.WithCad({Path.Combine(f, "ZB-100 机架.iam"), Path.Combine(f, "ZB-100 机架.idw")}, Sub(app)
             Dim write = Function(doc As String, sel As String, text As String, answer As DialogResult) As List(Of String)
-            Window.ActivateDocument(doc)
-            If sel Is Nothing Then Window.SelectObjects() Else Window.SelectObjects(sel)
-            Click("Ti_Button")
-            Ctl("BeizhuTextBox").Text = text
-            Return Click("Write_Button", answer)
+                Window.ActivateDocument(doc)
+                If sel Is Nothing Then Window.SelectObjects() Else Window.SelectObjects(sel)
+                Click("Ti_Button")
+                Ctl("BeizhuTextBox").Text = text
+                Return Click("Write_Button", answer)
             End Function
             Dim note = Function(file As String) Prop(app, file, "Comments", "Inventor Summary Information")
             Assert.Equal({Ask & "ZB-100 机架"}, write("ZB-100 机架.iam", Nothing, "不写", DialogResult.No))
@@ -144,7 +144,7 @@ Public Class PanelTests
             Assert.Equal({"图的模型", "球标"}, {note("ZB-100 机架.iam"), note("ZB-001 底板.ipt")})
             write("ZB-100 机架.idw", "球标 1 → ZB-001 底板.ipt", "不写", DialogResult.No)
             Assert.Equal("球标", note("ZB-001 底板.ipt"))
-            End Sub)
+        End Sub)
     End Sub
 
     <Fact>
@@ -171,7 +171,7 @@ Public Class PanelTests
             Ctl("BiaozhuTextBox").Focus()
             Assert.Equal({Ask & "ZB-100 机架"}, Click("OnlyWriteBiaoZhuButton", DialogResult.Yes))
             Assert.Equal({"焊接组件", "t2/Q235B"}, {Prop(app, "ZB-100 机架.iam", "规格材料"), Prop(app, "ZB-001 底板.ipt", "规格材料")})
-            End Sub)
+        End Sub)
     End Sub
 
     <Fact>
@@ -180,7 +180,7 @@ Public Class PanelTests
             Ctl("LiaoHaoTextBox").Text = "100200"
             Assert.Equal({"已将表格信息复制到剪切板"}, Click("CpInfoButton"))
             Assert.Equal("ZB-001" & vbTab & "底板" & vbTab & "100200", Clipboard.GetText())
-            End Sub)
+        End Sub)
     End Sub
 
     <Fact>
@@ -197,7 +197,7 @@ Public Class PanelTests
             Assert.True(CType(Ctl("OpenIdwButton"), Button).Enabled)
             Click("OpenIdwButton")
             Assert.Equal("ZB-100 机架.idw", Path.GetFileName(app.ActiveDocument.FullFileName))
-            End Sub)
+        End Sub)
     End Sub
 
     <Fact>
@@ -213,21 +213,34 @@ Public Class PanelTests
             Window.ActivateDocument("D-2 底板图.idw")
             Window.ActivateDocument("ZB-100 机架.iam")
             Assert.False(CType(Ctl("OpenIdwButton"), Button).Enabled)
-            End Sub)
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub Unselect_and_double_click_reload_the_boxes()
-        Cad.WithCad({Path.Combine(Cad.Samples(), "ZB-100 机架.iam")}, Sub(app)
+        Dim f = Cad.Samples()
+        Cad.WithCad({Path.Combine(f, "ZB-100 机架.iam"), Path.Combine(f, "ZB-100 机架.idw")}, Sub(app)
+            Dim code = Function(doc As String, first As String, other As String, left As String) As String
+                Window.ActivateDocument(doc)
+                Window.SelectObjects(first)
+                Click("Ti_Button")
+                Window.SelectObjects(first, other)
+                Window.SelectObjects(left)
+                Application.DoEvents()
+                Return Ctl("DaihaoTextBox").Text
+            End Function
+            ' one object left: an occurrence keeps what the panel shows, anything else reloads the document
+            Assert.Equal("ZB-001", code("ZB-100 机架.iam", "ZB-001 底板:1", "ZB-010 支架:1", "ZB-010 支架:1"))
+            Assert.Equal("ZB-100", code("ZB-100 机架.idw", "球标 1 → ZB-001 底板.ipt", "尺寸 100", "尺寸 100"))
+            Window.ActivateDocument("ZB-100 机架.iam")
             Window.SelectObjects("ZB-001 底板:1")
             Click("Ti_Button")
-            Assert.Equal("ZB-001", Ctl("DaihaoTextBox").Text)
             Window.SelectObjects()
             Assert.True(Ui.WaitFor(Function() Ctl("DaihaoTextBox").Text = "ZB-100"))
             Ctl("DaihaoTextBox").Text = "x"
             Window.DoubleClickObjects()
             Assert.Equal("ZB-100", Ctl("DaihaoTextBox").Text)
-            End Sub)
+        End Sub)
     End Sub
 
     <Fact>
@@ -245,6 +258,6 @@ Public Class PanelTests
             Ctl("CailiaoTextBox").Text = "45"
             GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Ctl("Label3"), {EventArgs.Empty})
             Assert.Equal("Q235B", Ctl("CailiaoTextBox").Text)
-            End Sub)
+        End Sub)
     End Sub
 End Class
