@@ -23,7 +23,7 @@ Namespace StandIn
     Public Property App As StandInApplication
     Public Property Window As MainWindow
     Public Property AddIn As Inventor.ApplicationAddInServer
-    ''' <summary>Answers for the next file dialogs, in order: a path is OK with it, Nothing is Cancel.</summary>
+    ''' <summary>Answers for the next file dialogs, in order: a path is OK with it, a folder is OK with the proposed file name in it, Nothing is Cancel.</summary>
     Public ReadOnly FileAnswers As New Queue(Of String)
 
     ''' <summary>Makes the Application and the main window, activates the add-in and opens the documents (paths).</summary>

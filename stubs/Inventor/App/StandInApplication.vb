@@ -258,7 +258,7 @@ Namespace StandIn
 
   ''' <summary>
   ''' The WinForms open and save dialogs. With CancelError set, Cancel raises an error. A test can
-  ''' answer instead through Host.FileAnswers (a path, or Nothing for Cancel).
+  ''' answer instead through Host.FileAnswers (a path, a folder for the proposed name there, or Nothing for Cancel).
   ''' </summary>
   Public Class FileDlg
     Implements Inventor.FileDialog
@@ -286,6 +286,7 @@ Namespace StandIn
       Dim answer As String
       If Host.FileAnswers.Count > 0 Then
         answer = Host.FileAnswers.Dequeue()
+        If answer IsNot Nothing AndAlso Directory.Exists(answer) Then answer = Path.Combine(answer, Path.GetFileName(FileName.Replace("\"c, "/"c)))
       Else
         If Filter <> "" Then d.Filter = Filter
         d.FilterIndex = FilterIndex
