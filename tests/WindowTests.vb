@@ -100,4 +100,96 @@ Public Class WindowTests
                         End Sub)
     End Sub
 
+    ''' <summary>The new-file window as a caller opens it, its template choices kept in config.</summary>
+    Private Shared Function NewFileWindow(config As String) As NewFile
+        Dim f As New NewFile()
+        f.GetType().GetField("configPath", Flags).SetValue(f, config)
+        f.Show()
+        Return f
+    End Function
+
+    Private Shared Sub Click(f As Form, name As String)
+        CType(M(f, name), Button).PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub NewFile_makes_a_sheet_metal_part_named_from_a_portal_number_and_opens_it()
+        Dim folder = Cad.Samples()
+        Cad.WithCad({}, Sub(app)
+                            SignIn()
+                            Dim f = NewFileWindow(Path.Combine(folder, "config.ini"))
+                            CType(M(f, "RadioButtonSheetMetal"), RadioButton).Checked = True
+                            CType(M(f, "Thickness_TextBox"), TextBox).Text = "3"
+                            Dim no = CType(M(f, "TextBoxPartNo"), TextBox)
+                            Click(f, "GetPartNo")
+                            Assert.True(Ui.WaitFor(Function() no.Text.StartsWith("P-")))
+                            Assert.False(CType(M(f, "GetPartNo"), Button).Enabled)
+                            Dim number = no.Text
+                            CType(M(f, "TextBoxDescription"), TextBox).Text = "底板"
+                            StandIn.Host.FileAnswers.Enqueue(folder)
+                            Click(f, "ButtonCreate")
+                            Assert.True(Ui.WaitFor(Function() f.IsDisposed))
+                            Dim saved = Path.Combine(folder, number & " 底板.ipt")
+                            Dim doc = CType(app.ActiveDocument, Inventor.PartDocument)
+                            Assert.Equal(saved, doc.FullFileName)
+                            Assert.Equal("{9C464203-9BAE-11D3-8BAD-0060B0CE6BB4}", doc.SubType)
+                            Assert.Equal(0.3, CDbl(G.OParameter(doc, "Thickness").Value), 6)
+                            Dim user = doc.PropertySets.Item("Inventor User Defined Properties")
+                            Assert.Equal({number, "底板"}, {user.Item("代号").Value, user.Item("名称").Value})
+                            Assert.NotEqual(number, LatestPart())
+                            G.UserToken = ""
+                        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NewFile_numbers_only_online_hands_unused_ones_back_and_remembers_custom_templates()
+        Dim folder = Cad.Samples(), config = Path.Combine(folder, "config.ini")
+        Cad.WithCad({}, Sub(app)
+                            Dim f = NewFileWindow(config)
+                            Assert.Equal({"当前为离线模式，无法获取PartNo。"}, Ui.Answering(Sub() Click(f, "GetPartNo")))
+                            SignIn()
+                            CType(M(f, "RadioButtonWeldment"), RadioButton).Checked = True
+                            Dim no = CType(M(f, "TextBoxPartNo"), TextBox)
+                            Click(f, "GetPartNo")
+                            Assert.True(Ui.WaitFor(Function() no.Text.StartsWith("A-")))
+                            Dim number = no.Text
+                            Dim latest = Function() DORDERIXModule.GetLatestPdmPartNumber(Inventor.DocumentTypeEnum.kAssemblyDocumentObject, G.UserToken)
+                            StandIn.Host.FileAnswers.Enqueue(Nothing)
+                            Click(f, "ButtonCreate")
+                            Assert.Empty(Window.DocumentNames)
+                            Ui.WaitFor(Function() False, 1)
+                            Assert.Equal(number, latest())
+                            f.Close()
+                            Ui.WaitFor(Function() False, 1)
+                            Assert.Equal(number, latest())
+                            Task.Run(Function() DORDERIXModule.CallRecycleApiAsync(number)).Wait()
+
+                            f = NewFileWindow(config)
+                            CType(M(f, "RadioButtonWeldment"), RadioButton).Checked = True
+                            StandIn.Host.FileAnswers.Enqueue(Path.Combine(folder, "W.iam"))
+                            Click(f, "ButtonCreate")
+                            Assert.True(Ui.WaitFor(Function() f.IsDisposed))
+                            Assert.Equal("{28EC8354-9024-440F-A8A2-0E0E55D635B0}", app.ActiveDocument.SubType)
+
+                            f = NewFileWindow(config)
+                            CType(M(f, "RadioButtonCustomTemplate"), RadioButton).Checked = True
+                            CType(M(f, "RadioButtonAssembly"), RadioButton).Checked = True
+                            CType(M(f, "TextBoxAssemblyTemplate"), TextBox).Text = Path.Combine(folder, "none.iam")
+                            Assert.Equal({"模板文件不存在: " & Path.Combine(folder, "none.iam")}, Ui.Answering(Sub() Click(f, "ButtonCreate")))
+                            CType(M(f, "RadioButtonPart"), RadioButton).Checked = True
+                            Dim custom = Path.Combine(folder, "ZB-002 立柱.ipt")
+                            CType(M(f, "TextBoxPartTemplate"), TextBox).Text = custom
+                            CType(M(f, "CheckBoxAsFileName"), CheckBox).Checked = False
+                            StandIn.Host.FileAnswers.Enqueue(Path.Combine(folder, "P.ipt"))
+                            Click(f, "ButtonCreate")
+                            Assert.True(Ui.WaitFor(Function() f.IsDisposed))
+                            Assert.Equal("ZB-002", app.ActiveDocument.PropertySets.Item("Inventor User Defined Properties").Item("代号").Value)
+                            f = NewFileWindow(config)
+                            Assert.Equal(custom, CType(M(f, "TextBoxPartTemplate"), TextBox).Text)
+                            Assert.Equal(Path.Combine(app.FileOptions.TemplatesPath, "Weldment.iam"), CType(M(f, "TextBoxWeldmentTemplate"), TextBox).Text)
+                            f.Close()
+                            G.UserToken = ""
+                        End Sub)
+    End Sub
+
 End Class
