@@ -173,6 +173,7 @@ Public Class WindowTests
 
                             f = NewFileWindow(config)
                             CType(M(f, "RadioButtonCustomTemplate"), RadioButton).Checked = True
+                            Assert.True(CType(M(f, "TextBoxPartTemplate"), TextBox).Enabled AndAlso CType(M(f, "GroupBoxTemplatePath"), GroupBox).Visible)
                             CType(M(f, "RadioButtonAssembly"), RadioButton).Checked = True
                             CType(M(f, "TextBoxAssemblyTemplate"), TextBox).Text = Path.Combine(folder, "none.iam")
                             Assert.Equal({"模板文件不存在: " & Path.Combine(folder, "none.iam")}, Ui.Answering(Sub() Click(f, "ButtonCreate")))
@@ -190,6 +191,109 @@ Public Class WindowTests
                             f.Close()
                             G.UserToken = ""
                         End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Parts_list_sync_on_a_drawing_loads_the_list_and_asks_before_overwriting()
+        Dim folder = Cad.Samples()
+        Cad.WithCad({Path.Combine(folder, "ZB-100 机架.idw")}, Sub(app)
+                            Dim f As New BOM_MXL_SYN_Form()
+                            f.Show()
+                            Dim state = CType(M(f, "state_TextBox"), TextBox)
+                            Assert.Equal({"ZB-100 机架", "服务器中不存在此明细"}, {CType(M(f, "zhudaihao_TextBox"), TextBox).Text, state.Text})
+                            Click(f, "GetMX_Button")
+                            Dim grid = CType(M(f, "MxbDataGridView"), DataGridView)
+                            Dim rows = grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow)
+                            Assert.Equal({"1 ZB-001 底板 1", "2 ZB-010 支架 2"}, rows.Select(Function(r) $"{r.Cells("xuhao").Value} {r.Cells("daihao").Value} {r.Cells("mingcheng").Value} {r.Cells("shuliang").Value}"))
+                            Assert.Equal({"成功发送到服务器"}, Ui.Answering(Sub() Click(f, "Send_singleMX_Button")))
+                            Dim model = Path.Combine(folder, "ZB-100 机架.iam")
+                            Assert.Equal({"服务器中已存在此明细", "否"}, {state.Text, DORDERIXModule.Check_zhumx_state(model, "ZB-100").zhankai})
+                            CType(M(f, "zhankai_CheckBox"), CheckBox).Checked = True
+                            Assert.Equal(1, Ui.Answering(Sub() Click(f, "Send_singleMX_Button"), DialogResult.No).Count)
+                            Assert.Equal("否", DORDERIXModule.Check_zhumx_state(model, "ZB-100").zhankai)
+                            Assert.Equal(2, Ui.Answering(Sub() Click(f, "Send_singleMX_Button"), DialogResult.Yes, DialogResult.OK).Count)
+                            Assert.Equal("是", DORDERIXModule.Check_zhumx_state(model, "ZB-100").zhankai)
+                            f.Close()
+                        End Sub)
+    End Sub
+
+    ''' <summary>A picture as a COM server hands it over: a handle of some picture type.</summary>
+    Private Class Picture
+        Implements stdole.IPictureDisp
+        Public Property PicType As Short
+        Public ReadOnly Property Handle As Integer Implements stdole.IPictureDisp.Handle
+        Public Property hPal As Integer Implements stdole.IPictureDisp.hPal
+        Public ReadOnly Property Type As Short Implements stdole.IPictureDisp.Type
+            Get
+                Return PicType
+            End Get
+        End Property
+        Public ReadOnly Property Width As Integer Implements stdole.IPictureDisp.Width
+        Public ReadOnly Property Height As Integer Implements stdole.IPictureDisp.Height
+        Public Sub Render(hdc As Integer, x As Integer, y As Integer, cx As Integer, cy As Integer, xSrc As Integer, ySrc As Integer, cxSrc As Integer, cySrc As Integer, prcWBounds As IntPtr) Implements stdole.IPictureDisp.Render
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub Pick_Excel_pictures_and_global_helpers_follow_the_rules_their_callers_rest_on()
+        Dim folder = Cad.Samples()
+        Cad.WithCad({Path.Combine(folder, "ZB-100 机架.iam")}, Sub(app)
+                            Dim picked As Object = "none"
+                            Answering(Of StandIn.PickDialog)(Sub() picked = New clsSelect().Pick(Inventor.SelectionFilterEnum.kAssemblyOccurrenceFilter), Sub(d) d.Choose("ZB-010 支架:2"))
+                            Assert.Equal("ZB-010 支架:2", picked.ToString())
+                            Answering(Of StandIn.PickDialog)(Sub() picked = New clsSelect().Pick(Inventor.SelectionFilterEnum.kAssemblyOccurrenceFilter), Sub(d) d.Cancel())
+                            Assert.Null(picked)
+
+                            Dim xl As Cl_xlApp = Nothing
+                            Dim texts = Ui.Answering(Sub() xl = New Cl_xlApp())
+                            Assert.Equal("无法打开 Excel", texts.Last())
+                            Assert.Null(xl.ExcelInstance)
+
+                            Dim fallback = CType(GetType(G).Assembly.GetType("SELNOTRA.My.Resources.Resources").GetProperty("chinesepic", Flags).GetValue(Nothing), Image)
+                            Assert.Equal(fallback.Size, New clsDocInfo With {.odoc = app.ActiveDocument}.Thumbnail.Size)
+                            Assert.Null(PictureConverter.IPictureDispToImage(New Picture With {.PicType = 1}))
+                            Assert.Throws(Of ArgumentException)(Function() New IPictureConverter().GetImage(New Picture With {.PicType = 3}))
+
+                            Dim doc = app.ActiveDocument
+                            Assert.False(G.GetCustomProperty(doc))
+                            doc.PropertySets.Item("Inventor User Defined Properties").Add(True, "拼装机构组件")
+                            Assert.True(G.GetCustomProperty(doc))
+                            Dim guid = CType(GetType(DORDERIX.StandardAddInServer).GetCustomAttributes(GetType(Runtime.InteropServices.GuidAttribute), False)(0), Runtime.InteropServices.GuidAttribute).Value
+                            Assert.Equal("{" & guid & "}", G.AddInClientID())
+                            Dim file = Path.Combine(folder, "res.bin")
+                            Assert.True(G.WriteEmbeddedResourceToFile({1, 2, 3}, file))
+                            Assert.True(G.WriteEmbeddedResourceToFile({4}, file))
+                            Assert.Equal({4}, IO.File.ReadAllBytes(file))
+                        End Sub)
+    End Sub
+
+    ''' <summary>Calls HttpClientCompat (a Friend module of the add-in) as the add-in's code does; what it throws is thrown here.</summary>
+    Private Shared Function Http(name As String, ParamArray args As Object()) As String
+        Try
+            Return CStr(GetType(G).Assembly.GetType("SELNOTRA.HttpClientCompat").GetMethod(name).Invoke(Nothing, args))
+        Catch ex As TargetInvocationException
+            Throw ex.InnerException
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub HttpClientCompat_gets_and_posts_with_a_bearer_token_and_reports_failures_and_timeouts()
+        Assert.Equal("1.0.0.0", JObject.Parse(Http("GetString", Services.Url & "/api/latest-version/"))("latest_version").ToString())
+        Assert.Throws(Of Net.Http.HttpRequestException)(Function() Http("GetString", Services.Url & "/api/userinfo/"))
+        SignIn()
+        Dim number = LatestPart(), recycle = Services.Url & "/api/partnumber/recycle/", body = "{""part_number"": """ & number & """}"
+        Assert.Contains("令牌无效", Http("PostString", recycle, body, "application/json", Nothing, 0, False))
+        Assert.Throws(Of Net.Http.HttpRequestException)(Function() Http("PostString", recycle, body, "application/json", " ", 0, True))
+        Assert.Equal(True, JObject.Parse(Http("PostString", recycle, body, "application/json", G.UserToken, 0, True))("ok").ToObject(Of Boolean))
+        Assert.Equal(number, LatestPart())
+        G.UserToken = ""
+        Dim silent As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        silent.Start()
+        Try
+            Assert.ThrowsAny(Of OperationCanceledException)(Function() Http("PostString", "http://127.0.0.1:" & CType(silent.LocalEndpoint, Net.IPEndPoint).Port & "/", "{}", "application/json", Nothing, 300, True))
+        Finally
+            silent.Stop()
+        End Try
     End Sub
 
 End Class
