@@ -166,6 +166,22 @@ Namespace StandIn
       _app = app
       Definitions = New ControlDefs(app)
       InputEvents = New InputEvents(app)
+      Dim place = CType(Definitions.AddButtonDefinition("放置", "AssemblyPlaceComponentCmd", Inventor.CommandTypesEnum.kShapeEditCmdType), ButtonDef)
+      AddHandler place.OnExecute, Sub(c) PlaceComponent()
+    End Sub
+    ''' <summary>Place Component: one occurrence, in the active assembly, of the file posted with kFileNameEvent (else the file an open dialog gives).</summary>
+    Private Sub PlaceComponent()
+      Dim asm = TryCast(_app.Docs.Active, StandInAssemblyDocument)
+      If asm Is Nothing Then Throw New InvalidOperationException("Place Component needs an active assembly")
+      Dim file = If(LastPrivateEvent.Key = Inventor.PrivateEventTypeEnum.kFileNameEvent, CStr(LastPrivateEvent.Value), Nothing)
+      LastPrivateEvent = Nothing
+      If file Is Nothing Then
+        Dim d As New FileDlg(_app) With {.Filter = "Components (*.ipt;*.iam)|*.ipt;*.iam", .DialogTitle = "Place Component"}
+        d.ShowOpen()
+        file = d.FileName
+      End If
+      If file <> "" Then asm.Place(file)
+      _app.ActiveView.Update()
     End Sub
     Public ReadOnly Property ControlDefinitions As Inventor.ControlDefinitions Implements Inventor.CommandManager.ControlDefinitions
       Get

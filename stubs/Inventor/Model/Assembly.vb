@@ -60,6 +60,18 @@ Namespace StandIn
         x.Add(New XElement("bomitem", New XAttribute("file", Rel(kv.Key, dir)), New XAttribute("number", kv.Value)))
       Next
     End Sub
+    ''' <summary>Places one new occurrence of the file, named after it with the next free number.</summary>
+    Public Sub Place(file As String)
+      Dim n = StandInDocuments.Norm(file)
+      Dim nd = Docs.Load(n)
+      If nd Is Nothing Then Throw New IO.FileNotFoundException("文件不存在：" & n, n)
+      Dim k = 1
+      While Occs.Items.Any(Function(q) q.Name = IO.Path.GetFileNameWithoutExtension(n) & ":" & k)
+        k += 1
+      End While
+      Occs.Items.Add(New StandInOccurrence(Me) With {.FilePath = n, .Doc = nd, .Name = IO.Path.GetFileNameWithoutExtension(n) & ":" & k})
+      Changed()
+    End Sub
     Public Sub Changed()
       Version += 1
       Dirty = True
