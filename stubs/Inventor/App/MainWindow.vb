@@ -45,7 +45,8 @@ Namespace StandIn
       AddHandler ObjectList.DoubleClick, Sub() Guard(Sub() _app.Commands.InputEvents.RaiseDoubleClick(_selected))
       AddHandler ObjectList.KeyDown, Sub(s, e) If e.KeyCode = Keys.Escape Then ObjectList.ClearSelected()
       AddHandler _app.UI.Changed, AddressOf RibbonChanged
-      AddHandler _app.Docs.ListChanged, Sub() RefreshDocuments()
+      ' A document opened from another thread (the add-in's background jobs) is listed on the window's own.
+      AddHandler _app.Docs.ListChanged, Sub() If InvokeRequired Then BeginInvoke(New MethodInvoker(AddressOf RefreshDocuments)) Else RefreshDocuments()
       AddHandler _app.Docs.Activated, Sub(d) RefreshAll()
       _app.Window = Me
       RefreshAll()
