@@ -138,9 +138,8 @@ Partial Public Class DORDERIXForm
             ' exception ends the command with no message.
             Dim en_dim As DrawingDimension = g_inventorApplication.CommandManager.Pick(SelectionFilterEnum.kDrawingDimensionFilter, "选择尺寸标注")
             If Not en_dim Is Nothing Then
-                ' The formatted text is replaced as a whole without the value tag, so the measured
-                ' value is no longer shown; only "±0.5" appears.
-                en_dim.Text.FormattedText = "±0.5"
+                ' Keeping the <DimensionValue/> tag keeps the measured value before the tolerance.
+                en_dim.Text.FormattedText = "<DimensionValue/>±0.5"
             End If
         Catch ex As Exception
 
