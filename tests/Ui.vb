@@ -2,6 +2,9 @@ Imports System.Threading
 
 ' Test helpers: Mono's WinForms wants one UI thread, so test bodies run on one long-lived thread
 ' with a message loop; modal message boxes are answered from that thread.
+' Every test that makes a control does so inside Run: Mono's WindowsFormsSynchronizationContext
+' posts all work (Run's bodies, the add-in's Await continuations) to the thread that made the first
+' control of the process, and a control made first on a test thread leaves Run waiting for good.
 Public Module Ui
     Private context As SynchronizationContext
 
