@@ -104,19 +104,32 @@ Public Module DORDERIXModule
         ApplyTheme(frm, dark)
     End Sub
 
+    '每个控件着暗色前的背景色与前景色
+    Private ReadOnly themeOriginals As New Dictionary(Of Control, Color())
+
     Private Sub ApplyTheme(ctl As Control, dark As Boolean)
-        Dim isInput As Boolean = TypeOf ctl Is TextBoxBase OrElse TypeOf ctl Is ComboBox OrElse TypeOf ctl Is ListBox
-        Dim isButton As Boolean = TypeOf ctl Is ButtonBase
-        If dark Then
-            ctl.BackColor = If(isInput OrElse isButton, Color.FromArgb(62, 62, 66), Color.FromArgb(45, 45, 48))
-            ctl.ForeColor = Color.Gainsboro
-        Else
-            ctl.BackColor = If(isInput, AddinGlobal.ControlBackColour, If(isButton, AddinGlobal.ControlHighlightedColour, AddinGlobal.BackColour))
-            ctl.ForeColor = AddinGlobal.ForeColour
-        End If
+        '子控件先行：它们继承的颜色在父控件变色前读取
         For Each child As Control In ctl.Controls
             ApplyTheme(child, dark)
         Next
+        Dim isInput As Boolean = TypeOf ctl Is TextBoxBase OrElse TypeOf ctl Is ComboBox OrElse TypeOf ctl Is ListBox
+        Dim isButton As Boolean = TypeOf ctl Is ButtonBase
+        Dim darkBack = If(isInput OrElse isButton, Color.FromArgb(62, 62, 66), Color.FromArgb(45, 45, 48))
+        If dark Then
+            If Not themeOriginals.ContainsKey(ctl) Then themeOriginals(ctl) = {ctl.BackColor, ctl.ForeColor}
+            ctl.BackColor = darkBack
+            ctl.ForeColor = Color.Gainsboro
+        Else
+            '恢复控件自己的原颜色（无记录时用AddinGlobal的）；暗色期间被改过的颜色（如CheckValue的红绿）保留
+            Dim original As Color() = Nothing
+            If themeOriginals.TryGetValue(ctl, original) Then
+                themeOriginals.Remove(ctl)
+            Else
+                original = {If(isInput, AddinGlobal.ControlBackColour, If(isButton, AddinGlobal.ControlHighlightedColour, AddinGlobal.BackColour)), AddinGlobal.ForeColour}
+            End If
+            If ctl.BackColor = darkBack Then ctl.BackColor = original(0)
+            If ctl.ForeColor = Color.Gainsboro Then ctl.ForeColor = original(1)
+        End If
     End Sub
 
     Public Function IsInventorUsingDarkTheme() As Boolean
