@@ -13,6 +13,8 @@ Namespace StandIn
     ''' <summary>Open… asks with a file dialog (Host.FileAnswers answers it in a test); Close closes the active document.</summary>
     Public ReadOnly OpenButton As New Button With {.Text = "Open…", .AutoSize = True}
     Public ReadOnly CloseButton As New Button With {.Text = "Close", .AutoSize = True}
+    ''' <summary>What the program's ribbon reset does: raises OnResetRibbonInterface.</summary>
+    Public ReadOnly ResetRibbonButton As New Button With {.Text = "Reset ribbon", .AutoSize = True}
     Public ReadOnly StatusLabel As New ToolStripStatusLabel With {.Spring = True, .TextAlign = ContentAlignment.MiddleLeft}
     Private ReadOnly _objectsTitle As New Label With {.Dock = DockStyle.Top, .Height = 20}
     Private ReadOnly _docks As New Panel With {.Dock = DockStyle.Fill}
@@ -31,8 +33,9 @@ Namespace StandIn
 
       AddHandler OpenButton.Click, AddressOf OpenClicked
       AddHandler CloseButton.Click, Sub() If _app.Docs.Active IsNot Nothing Then Guard(Sub() _app.Docs.CloseDocument(_app.Docs.Active))
+      AddHandler ResetRibbonButton.Click, Sub() Guard(AddressOf _app.UI.Events.RaiseResetRibbon)
       Dim docButtons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .AutoSize = True}
-      docButtons.Controls.AddRange({OpenButton, CloseButton})
+      docButtons.Controls.AddRange({OpenButton, CloseButton, ResetRibbonButton})
       Dim docs As New GroupBox With {.Text = "Documents", .Dock = DockStyle.Left, .Width = 260}
       docs.Controls.AddRange({DocumentList, docButtons})
       Dim objects As New GroupBox With {.Text = "Objects", .Dock = DockStyle.Fill}
