@@ -24,6 +24,8 @@ Public Module Services
         SELNOTRA.Globals.BomServerUrl = address
         SELNOTRA.Globals.PortalUrl = address
         SELNOTRA.Globals.VaultServer = "127.0.0.1:" & port
+        ' The update service's version only: its enable answer is always "disable" (StartTests points enableApiUrl at it for one test).
+        SELNOTRA.Globals.latestVersionApiUrl = address & "/api/latest-version/"
         Return address
     End Function
 End Module
