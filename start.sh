@@ -2,6 +2,8 @@
 # Starts the stand-in services and the stand-in CAD program with the add-in loaded, on the
 # documents named as arguments (paths of .ipt, .iam, .idw files).
 set -euo pipefail
+docs=()
+for d in "$@"; do docs+=("$(realpath -m -- "$d")"); done # paths are the caller's, taken before the cd
 cd "$(dirname "$0")"
 dotnet build stubs/Servers/Servers.vbproj -nologo -v q -clp:ErrorsOnly
 dotnet build stubs/Inventor/App/InventorStandIn.vbproj -nologo -v q -clp:ErrorsOnly
@@ -25,6 +27,6 @@ export SELNOTRA_BOM_SERVER="http://127.0.0.1:$port"
 export SELNOTRA_PORTAL="http://127.0.0.1:$port"
 export SELNOTRA_VAULT_SERVER="127.0.0.1:$port"
 export MONO_IOMAP=all PATH="$PWD/stubs/Explorer:$PATH"
-mono stubs/Inventor/App/bin/Debug/net48/InventorStandIn.exe "$@" &
+mono stubs/Inventor/App/bin/Debug/net48/InventorStandIn.exe ${docs[@]+"${docs[@]}"} &
 app=$!
 wait $app
