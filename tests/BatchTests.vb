@@ -19,10 +19,6 @@ Public Class BatchTests
         If TypeOf c Is CheckBox Then CType(c, CheckBox).Checked = Not CType(c, CheckBox).Checked
     End Sub
 
-    Private Shared Function Field(o As Object, name As String) As Object
-        Return o.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(o)
-    End Function
-
     Private Shared Function Column(grid As DataGridView, name As String, Optional visibleOnly As Boolean = True) As List(Of String)
         Return grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) r.Visible OrElse Not visibleOnly).Select(Function(r) CStr(r.Cells(name).Value)).ToList()
     End Function
@@ -48,7 +44,7 @@ Public Class BatchTests
                     Sub(app)
                         Using form As New BatchExportForm(Asm(app))
                             form.Show()
-                            Dim grid = CType(Field(form, "_dgv"), DataGridView)
+                            Dim grid = CType(Member(form, "_dgv"), DataGridView)
                             Click(form, "All levels")
                             Assert.Equal({"ZB-100 机架", "ZB-001 底板", "ZB-010 支架", "ZB-002 立柱"}, Column(grid, "Name"))
                             Assert.Equal({"Yes", "Yes", "No", "No"}, Column(grid, "HasIDW"))
@@ -79,7 +75,7 @@ Public Class BatchTests
                     Sub(app)
                         Using form As New BatchExportForm(Asm(app))
                             form.Show()
-                            Dim grid = CType(Field(form, "_dgv"), DataGridView)
+                            Dim grid = CType(Member(form, "_dgv"), DataGridView)
                             Dim merge = CType(Ctl(form, "Merge PDF"), CheckBox)
                             Assert.Equal({"ZB-100 机架", "ZB-001 底板", "ZB-010 支架"}, Column(grid, "Name"))
                             Click(form, "Select All")
@@ -138,7 +134,7 @@ Public Class BatchTests
                         Using form As New DORDERIX.FileManagerForm(app)
                             form.Show()
                             Dim tab = CType(Ctl(form, tabText), TabPage)
-                            CType(Field(form, "_tabs"), TabControl).SelectedTab = tab
+                            CType(Member(form, "_tabs"), TabControl).SelectedTab = tab
                             Click(tab, "扫描装配体")
                             body(folder, form, tab)
                         End Using
@@ -149,7 +145,7 @@ Public Class BatchTests
     Public Sub File_manager_renames_a_part_with_its_drawing_and_repoints_the_assembly()
         WithFileManager("批量重命名",
             Sub(folder, form, tab)
-                Dim grid = CType(Field(form, "_renameGrid"), DataGridView)
+                Dim grid = CType(Member(form, "_renameGrid"), DataGridView)
                 Assert.Equal({"ZB-001 底板", "ZB-002 立柱", "ZB-010 支架"}, Column(grid, "OldName"))
                 Click(tab, "按属性生成新文件名")
                 Assert.Equal({"底板", "立柱", "支架"}, Column(grid, "NewName"))
@@ -169,7 +165,7 @@ Public Class BatchTests
     Public Sub File_manager_copies_and_replaces_then_replaces_in_batch()
         WithFileManager("复制/批量替换",
             Sub(folder, form, tab)
-                Dim grid = CType(Field(form, "_replaceGrid"), DataGridView)
+                Dim grid = CType(Member(form, "_replaceGrid"), DataGridView)
                 Dim iam = Path.Combine(folder, "ZB-100 机架.iam")
                 grid.Rows(0).Cells("Select").Value = True
                 grid.Rows(0).Cells("NewName").Value = "ZB-003 底板"
@@ -194,7 +190,7 @@ Public Class BatchTests
     Public Sub File_manager_fills_properties_from_file_names_with_the_drawings()
         WithFileManager("iProperty同步",
             Sub(folder, form, tab)
-                Dim grid = CType(Field(form, "_propertyGrid"), DataGridView)
+                Dim grid = CType(Member(form, "_propertyGrid"), DataGridView)
                 Assert.Equal({"ZB-001", "ZB-002", "ZB-010", "ZB-100"}, Column(grid, "PartNumber"))
                 Assert.Equal({"底板", "立柱", "支架", "机架"}, Column(grid, "Description"))
                 grid.Rows(3).Cells("Description").Value = "机架总成"
@@ -214,14 +210,14 @@ Public Class BatchTests
         WithFileManager("完整打包",
             Sub(folder, form, tab)
                 Dim pack = Path.Combine(folder, "ZB-100 机架_Pack")
-                Assert.Equal(pack, CType(Field(form, "_packFolderText"), TextBox).Text)
+                Assert.Equal(pack, CType(Member(form, "_packFolderText"), TextBox).Text)
                 Assert.Equal({"打包完成。" & vbCrLf & pack}, Ui.Answering(Sub() Click(tab, "开始打包")))
                 Assert.Equal({"ZB-001 底板.idw", "ZB-001 底板.ipt", "ZB-002 立柱.ipt", "ZB-010 支架.iam", "ZB-100 机架.iam", "ZB-100 机架.idw"},
                              System.IO.Directory.GetFiles(pack).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal))
                 Assert.Contains("model=""ZB-100 机架.iam""", System.IO.File.ReadAllText(Path.Combine(pack, "ZB-100 机架.idw")))
                 Assert.Contains("file=""ZB-010 支架.iam""", System.IO.File.ReadAllText(Path.Combine(pack, "ZB-100 机架.iam")))
                 Ui.Answering(Sub() Click(tab, "开始打包"))
-                Assert.Equal(Path.Combine(pack, "ZB-100 机架_2.iam"), CType(Field(form, "_packGrid"), DataGridView).Rows(3).Cells("Target").Value)
+                Assert.Equal(Path.Combine(pack, "ZB-100 机架_2.iam"), CType(Member(form, "_packGrid"), DataGridView).Rows(3).Cells("Target").Value)
                 Assert.Contains("file=""ZB-001 底板_2.ipt""", System.IO.File.ReadAllText(Path.Combine(pack, "ZB-100 机架_2.iam")))
             End Sub, absolute:=True)
     End Sub
@@ -236,7 +232,7 @@ Public Class BatchTests
                         End Sub)
         WithFileManager("批量重命名",
             Sub(folder, form, tab)
-                Dim grid = CType(Field(form, "_renameGrid"), DataGridView)
+                Dim grid = CType(Member(form, "_renameGrid"), DataGridView)
                 For Each r As DataGridViewRow In grid.Rows
                     r.Cells("Select").Value = False
                 Next
@@ -269,7 +265,7 @@ Public Class BatchTests
     End Function
 
     Private Shared Function Import(form As DORDERIX.BomExcelImportForm, file As String) As List(Of String)
-        CType(Field(form, "txtExcelPath"), TextBox).Text = file
+        CType(Member(form, "txtExcelPath"), TextBox).Text = file
         Return Ui.Answering(Sub() Click(form, "填写数据"))
     End Function
 
@@ -284,7 +280,7 @@ Public Class BatchTests
                             form.Show()
                             Dim summary = Import(form, file).Single()
                             Assert.StartsWith(String.Join(Environment.NewLine, {"导入完成", "Excel 有效零件号: 3", "Inventor 文档数量: 4", "成功匹配并写入: 2", "Excel 未找到: 2", "失败: 0", "BOM 模板: 已导入", "", "未匹配代号:", " - ZB-100 机架", " - ZB-010 支架"}), summary)
-                            Assert.Equal(summary, CType(Field(form, "txtResult"), TextBox).Text)
+                            Assert.Equal(summary, CType(Member(form, "txtResult"), TextBox).Text)
                             Assert.Contains("BOM 模板: 当前 BOM 已符合要求", Import(form, file).Single())
                         End Using
                     End Sub)

@@ -28,6 +28,11 @@ Public Module Cad
         End Get
     End Property
 
+    ''' <summary>A control of the add-in's side panel by name.</summary>
+    Public Function Find(Of T)(name As String) As T
+        Return CType(CObj(Panel.Controls.Find(name, True).Single()), T)
+    End Function
+
     ''' <summary>The add-in's side panel (the form the dock window shows).</summary>
     Public ReadOnly Property Panel As SELNOTRA.DORDERIXForm
         Get

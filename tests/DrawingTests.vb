@@ -2,18 +2,12 @@
 ' refresh, parts-list column widths, dimension texts and balloon order.
 Public Class DrawingTests
 
-    ' Raises Click as a click does (PerformClick skips hidden controls).
     Private Shared Sub Click(name As String)
-        Dim c = Cad.Panel.Controls.Find(name, True).Single()
-        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+        Ui.Click(Find(Of Control)(name))
     End Sub
 
-    Private Shared Function Find(Of T)(name As String) As T
-        Return CType(CObj(Cad.Panel.Controls.Find(name, True).Single()), T)
-    End Function
-
     Private Shared Sub Tool(name As String)
-        CType(Cad.Panel.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Cad.Panel), ToolStripButton).PerformClick()
+        CType(Member(Cad.Panel, name), ToolStripButton).PerformClick()
     End Sub
 
     ''' <summary>Answers the dialogs action opens, in order: a message box with OK; an input box types the next answer

@@ -4,16 +4,9 @@ Public Class ModelTests
 
     Private Const Flags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public
 
-    ''' <summary>A control or field of a form (the add-in's are Friend).</summary>
-    Private Shared Function Member(owner As Object, name As String) As Object
-        Dim p = owner.GetType().GetProperty(name, Flags)
-        Return If(p IsNot Nothing, p.GetValue(owner), owner.GetType().GetField(name, Flags).GetValue(owner))
-    End Function
-
     ''' <summary>Clicks the named button, picture, menu item or tool button.</summary>
     Private Shared Sub Press(owner As Object, name As String)
-        Dim c = Member(owner, name)
-        c.GetType().GetMethod("OnClick", Flags, Nothing, {GetType(EventArgs)}, Nothing).Invoke(c, {EventArgs.Empty})
+        Click(Member(owner, name))
     End Sub
 
     Private Shared Function Open(Of T As Form)() As T

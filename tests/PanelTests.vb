@@ -10,18 +10,15 @@ Public Class PanelTests
         File.WriteAllText(p, xml)
         Return p
     End Function
-    Private Shared Function Ctl(name As String) As Control
-        Return Cad.Panel.Controls.Find(name, True)(0)
-    End Function
     Private Shared Function Click(name As String, ParamArray answers As DialogResult()) As List(Of String)
-        Return Ui.Answering(Sub() CType(Ctl(name), Button).PerformClick(), answers)
+        Return Ui.Answering(Sub() CType(Find(Of Control)(name), Button).PerformClick(), answers)
     End Function
     Private Shared Function Boxes() As String()
-        Return BoxNames.Select(Function(n) Ctl(n).Text).ToArray()
+        Return BoxNames.Select(Function(n) Find(Of Control)(n).Text).ToArray()
     End Function
     Private Shared Sub Fill(ParamArray values As String())
         For i = 0 To values.Length - 1
-            Ctl(BoxNames(i)).Text = values(i)
+            Find(Of Control)(BoxNames(i)).Text = values(i)
         Next
     End Sub
     Private Shared Function Prop(app As StandIn.StandInApplication, file As String, name As String, Optional setName As String = "Inventor User Defined Properties") As String
@@ -101,16 +98,16 @@ Public Class PanelTests
         Dim p = Save(Cad.Samples(), "P-7 轴套.ipt", "<part material=""45"" mass=""2.3456""><material name=""45""/><material name=""40Cr""/></part>")
         Cad.WithCad({p}, Sub(app)
             Click("Ti_Button")
-            Ctl("CailiaoTextBox").Text = "40Cr"
-            Ctl("BiaozhuTextBox").Text = "40Cr 调质"
-            Ctl("BeizhuTextBox").Text = "发黑"
-            Ctl("LiaoHaoTextBox").Text = "100300"
+            Find(Of Control)("CailiaoTextBox").Text = "40Cr"
+            Find(Of Control)("BiaozhuTextBox").Text = "40Cr 调质"
+            Find(Of Control)("BeizhuTextBox").Text = "发黑"
+            Find(Of Control)("LiaoHaoTextBox").Text = "100300"
             Assert.Equal({Ask & "P-7 轴套"}, Click("Write_Button", DialogResult.Yes))
             app.ActiveDocument.Save()
-            Dim box = Function(n As String) Ctl(n).ForeColor
+            Dim box = Function(n As String) Find(Of Control)(n).ForeColor
                 Assert.Equal({Color.Green, Color.Green, Color.Green, Color.Green, Color.Black}, {box("DaihaoTextBox"), box("MingchengTextBox"), box("ZhongliangTextBox"), box("ShejiTextBox"), box("BiaozhuTextBox")})
-                Ctl("DaihaoTextBox").Text = "P-8"
-                Ctl("BiaozhuTextBox").Text = "45"
+                Find(Of Control)("DaihaoTextBox").Text = "P-8"
+                Find(Of Control)("BiaozhuTextBox").Text = "45"
                 Click("Write_Button", DialogResult.Yes)
                 Assert.Equal({Color.Red, Color.Red}, {box("DaihaoTextBox"), box("BiaozhuTextBox")})
                 Assert.Equal({Ask & "P-7 轴套"}, Click("Write_Button", DialogResult.No))
@@ -129,7 +126,7 @@ Public Class PanelTests
                 Window.ActivateDocument(doc)
                 If sel Is Nothing Then Window.SelectObjects() Else Window.SelectObjects(sel)
                 Click("Ti_Button")
-                Ctl("BeizhuTextBox").Text = text
+                Find(Of Control)("BeizhuTextBox").Text = text
                 Return Click("Write_Button", answer)
             End Function
             Dim note = Function(file As String) Prop(app, file, "Comments", "Inventor Summary Information")
@@ -151,24 +148,24 @@ Public Class PanelTests
     Public Sub Field_buttons_read_and_write_only_their_field()
         Dim f = Cad.Samples()
         Cad.WithCad({Path.Combine(f, "ZB-001 底板.ipt")}, Sub(app)
-            Dim pair = {Ctl("OnlyMingChengButton"), Ctl("OnlyWriteMingChengButton")}
+            Dim pair = {Find(Of Control)("OnlyMingChengButton"), Find(Of Control)("OnlyWriteMingChengButton")}
             Assert.False(pair.Any(Function(b) b.Visible))
-            Ctl("MingchengTextBox").Focus()
+            Find(Of Control)("MingchengTextBox").Focus()
             Assert.True(Ui.WaitFor(Function() pair.All(Function(b) b.Visible)))
             Fill("x", "x", "x", "x", "x", "x", "x", "x")
             Click("OnlyMingChengButton")
             Assert.Equal({"x", "底板", "x", "x", "x", "x", "x", "x"}, Boxes())
-            Ctl("LiaoHaoTextBox").Focus()
+            Find(Of Control)("LiaoHaoTextBox").Focus()
             Click("OnlyLiaohaoButton")
-            Assert.Equal("100200", Ctl("LiaoHaoTextBox").Text)
-            Ctl("DaihaoTextBox").Focus()
+            Assert.Equal("100200", Find(Of Control)("LiaoHaoTextBox").Text)
+            Find(Of Control)("DaihaoTextBox").Focus()
             Assert.Equal({Ask & "ZB-001 底板"}, Click("OnlyWriteDaihaoButton", DialogResult.Yes))
             Assert.Equal({"x", "底板", "t2/Q235B"}, {Prop(app, "ZB-001 底板.ipt", "代号"), Prop(app, "ZB-001 底板.ipt", "名称"), Prop(app, "ZB-001 底板.ipt", "规格材料")})
             ' 规格材料's write button writes TheFocusDoc: from a drawing, its model, even with a balloon selected
             app.Docs.Open(Path.Combine(f, "ZB-100 机架.idw"), True)
             Window.SelectObjects("球标 1 → ZB-001 底板.ipt")
-            Ctl("BiaozhuTextBox").Text = "焊接组件"
-            Ctl("BiaozhuTextBox").Focus()
+            Find(Of Control)("BiaozhuTextBox").Text = "焊接组件"
+            Find(Of Control)("BiaozhuTextBox").Focus()
             Assert.Equal({Ask & "ZB-100 机架"}, Click("OnlyWriteBiaoZhuButton", DialogResult.Yes))
             Assert.Equal({"焊接组件", "t2/Q235B"}, {Prop(app, "ZB-100 机架.iam", "规格材料"), Prop(app, "ZB-001 底板.ipt", "规格材料")})
         End Sub)
@@ -177,7 +174,7 @@ Public Class PanelTests
     <Fact>
     Public Sub Copy_puts_code_name_and_number_on_the_clipboard()
         Cad.WithCad({Path.Combine(Cad.Samples(), "ZB-001 底板.ipt")}, Sub(app)
-            Ctl("LiaoHaoTextBox").Text = "100200"
+            Find(Of Control)("LiaoHaoTextBox").Text = "100200"
             Assert.Equal({"已将表格信息复制到剪切板"}, Click("CpInfoButton"))
             Assert.Equal("ZB-001" & vbTab & "底板" & vbTab & "100200", Clipboard.GetText())
         End Sub)
@@ -194,7 +191,7 @@ Public Class PanelTests
             Assert.Equal("/select," & Path.Combine(f, "ZB-100 机架.iam"), File.ReadAllText(log).Trim())
             Click("OpenModelButton")
             Assert.Equal("ZB-100 机架.iam", Path.GetFileName(app.ActiveDocument.FullFileName))
-            Assert.True(CType(Ctl("OpenIdwButton"), Button).Enabled)
+            Assert.True(CType(Find(Of Control)("OpenIdwButton"), Button).Enabled)
             Click("OpenIdwButton")
             Assert.Equal("ZB-100 机架.idw", Path.GetFileName(app.ActiveDocument.FullFileName))
         End Sub)
@@ -212,7 +209,7 @@ Public Class PanelTests
             Assert.Equal({"本地模型位置没有找到工程图文件，请确认工程图文件名是否与模型一致"}, Click("OpenIdwButton"))
             Window.ActivateDocument("D-2 底板图.idw")
             Window.ActivateDocument("ZB-100 机架.iam")
-            Assert.False(CType(Ctl("OpenIdwButton"), Button).Enabled)
+            Assert.False(CType(Find(Of Control)("OpenIdwButton"), Button).Enabled)
         End Sub)
     End Sub
 
@@ -227,7 +224,7 @@ Public Class PanelTests
                 Window.SelectObjects(first, other)
                 Window.SelectObjects(left)
                 Application.DoEvents()
-                Return Ctl("DaihaoTextBox").Text
+                Return Find(Of Control)("DaihaoTextBox").Text
             End Function
             ' one object left: an occurrence keeps what the panel shows, anything else reloads the document
             Assert.Equal("ZB-001", code("ZB-100 机架.iam", "ZB-001 底板:1", "ZB-010 支架:1", "ZB-010 支架:1"))
@@ -236,28 +233,28 @@ Public Class PanelTests
             Window.SelectObjects("ZB-001 底板:1")
             Click("Ti_Button")
             Window.SelectObjects()
-            Assert.True(Ui.WaitFor(Function() Ctl("DaihaoTextBox").Text = "ZB-100"))
-            Ctl("DaihaoTextBox").Text = "x"
+            Assert.True(Ui.WaitFor(Function() Find(Of Control)("DaihaoTextBox").Text = "ZB-100"))
+            Find(Of Control)("DaihaoTextBox").Text = "x"
             Window.DoubleClickObjects()
-            Assert.Equal("ZB-100", Ctl("DaihaoTextBox").Text)
+            Assert.Equal("ZB-100", Find(Of Control)("DaihaoTextBox").Text)
         End Sub)
     End Sub
 
     <Fact>
     Public Sub Material_button_and_label_fill_the_material_box()
         Cad.WithCad({Path.Combine(Cad.Samples(), "ZB-002 立柱.ipt")}, Sub(app)
-            Ctl("ChooseMaterialButton").Visible = True
+            Find(Of Control)("ChooseMaterialButton").Visible = True
             Click("ChooseMaterialButton")
             Dim chooser = Application.OpenForms.OfType(Of CaiLiaoForm)().Single()
             Dim list = chooser.Controls.OfType(Of ListBox)().Single()
             Assert.Equal({"45", "Q235B"}, list.Items.Cast(Of String)())
             list.SelectedItem = "Q235B"
             chooser.Controls.OfType(Of Button)().Single().PerformClick()
-            Assert.Equal("Q235B", Ctl("CailiaoTextBox").Text)
+            Assert.Equal("Q235B", Find(Of Control)("CailiaoTextBox").Text)
             Assert.True(chooser.IsDisposed)
-            Ctl("CailiaoTextBox").Text = "45"
-            GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Ctl("Label3"), {EventArgs.Empty})
-            Assert.Equal("Q235B", Ctl("CailiaoTextBox").Text)
+            Find(Of Control)("CailiaoTextBox").Text = "45"
+            GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Find(Of Control)("Label3"), {EventArgs.Empty})
+            Assert.Equal("Q235B", Find(Of Control)("CailiaoTextBox").Text)
         End Sub)
     End Sub
 End Class

@@ -6,12 +6,6 @@ Imports Newtonsoft.Json
 Public Class ServerJobTests
     Private Const Hidden = BindingFlags.NonPublic Or BindingFlags.Instance
 
-    ' The panel's parts-list buttons are hidden in the designer and PerformClick skips a hidden
-    ' control: this raises Click as a click does.
-    Private Shared Sub Click(c As Control)
-        GetType(Control).GetMethod("OnClick", Hidden).Invoke(c, {EventArgs.Empty})
-    End Sub
-
     Private Shared Function Find(owner As Control, name As String) As Object
         Return owner.Controls.Find(name, True).Single()
     End Function
@@ -19,11 +13,6 @@ Public Class ServerJobTests
     Private Shared Sub Press(owner As Control, name As String)
         CType(Find(owner, name), Button).PerformClick()
     End Sub
-
-    ' A form's Friend member (menus are not among its controls).
-    Private Shared Function Member(owner As Object, name As String) As Object
-        Return owner.GetType().GetProperty(name, Hidden).GetValue(owner)
-    End Function
 
     Private Shared Function Stored(path As String) As Mingxi
         Return JsonConvert.DeserializeObject(Of Mingxi)(DORDERIXModule.GetData(Services.Url & "/inv/", path))

@@ -2,11 +2,6 @@
 ' tab and its panel's refresh (issue: stand-in and start).
 Public Class StartTests
 
-    ''' <summary>A control of the add-in's panel by name.</summary>
-    Private Shared Function Find(Of T As Control)(name As String) As T
-        Return CType(Cad.Panel.Controls.Find(name, True).Single(), T)
-    End Function
-
     ''' <summary>Each ribbon as "ribbon: tab › panel: buttons › panel: …"; a split button's controls joined by "+".</summary>
     Private Shared Function Ribbons(app As StandIn.StandInApplication) As String()
         Return {"ZeroDoc", "Part", "Assembly", "Drawing"}.Select(

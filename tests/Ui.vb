@@ -42,6 +42,19 @@ Public Module Ui
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 
+    Private Const Hidden = Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Static
+
+    ''' <summary>A Friend member (control, menu, field) of owner by name.</summary>
+    Public Function Member(owner As Object, name As String) As Object
+        Dim p = owner.GetType().GetProperty(name, Hidden)
+        Return If(p IsNot Nothing, p.GetValue(owner), owner.GetType().GetField(name, Hidden).GetValue(owner))
+    End Function
+
+    ''' <summary>Raises a control's or tool item's Click as a click does; PerformClick skips hidden controls.</summary>
+    Public Sub Click(c As Object)
+        c.GetType().GetMethod("OnClick", Hidden, Nothing, {GetType(EventArgs)}, Nothing).Invoke(c, {EventArgs.Empty})
+    End Sub
+
     ''' <summary>Pumps messages until the condition holds (or times out).</summary>
     Public Function WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 20) As Boolean
         Dim until = DateTime.Now.AddSeconds(seconds)

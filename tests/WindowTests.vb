@@ -8,13 +8,6 @@ Public Class WindowTests
 
     Private Const Flags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
 
-    ''' <summary>A Friend member (control, field) of o by name.</summary>
-    Private Shared Function M(o As Object, name As String) As Object
-        Dim t = o.GetType()
-        Dim p = t.GetProperty(name, Flags)
-        Return If(p IsNot Nothing, p.GetValue(o), t.GetField(name, Flags).GetValue(o))
-    End Function
-
     Private Shared Function Open(Of T As Form)() As T
         Return Application.OpenForms.OfType(Of T)().LastOrDefault()
     End Function
@@ -46,26 +39,26 @@ Public Class WindowTests
     <Fact>
     Public Sub Login_from_the_panel_signs_in_shows_the_state_again_and_logs_out()
         Cad.WithCad({}, Sub(app)
-                            CType(M(Cad.Panel, "ToolStripButton6"), ToolStripButton).PerformClick()
+                            CType(Member(Cad.Panel, "ToolStripButton6"), ToolStripButton).PerformClick()
                             Dim login = Open(Of LOGIN)()
-                            CType(M(login, "TextBox_user"), TextBox).Text = "demo"
-                            CType(M(login, "TextBox_pass"), TextBox).Text = "demo123"
-                            CType(M(login, "Button_Vault_Sure"), Button).PerformClick()
+                            CType(Member(login, "TextBox_user"), TextBox).Text = "demo"
+                            CType(Member(login, "TextBox_pass"), TextBox).Text = "demo123"
+                            CType(Member(login, "Button_Vault_Sure"), Button).PerformClick()
                             Assert.True(Ui.WaitFor(Function() login.IsDisposed))
                             Assert.Equal({"demo", "demo@localhost", "Pro", "1"}, {LOGIN.LastLoginUser, LOGIN.LastLoginEmail, G.UserType, G.SelnotraUserID})
                             Assert.True(DORDERIXModule.IsUserTokenValid())
                             Assert.NotEqual("", G.RefreshToken)
 
-                            CType(M(Cad.Panel, "ToolStripButton6"), ToolStripButton).PerformClick()
+                            CType(Member(Cad.Panel, "ToolStripButton6"), ToolStripButton).PerformClick()
                             login = Open(Of LOGIN)()
-                            Ui.WaitFor(Function() CType(M(login, "lblStatus"), Label).Text <> "请输入用户名和密码", 2)
-                            Assert.Equal("Pro 已经登入", CType(M(login, "lblStatus"), Label).Text)
-                            Assert.Equal("demo", CType(M(login, "TextBox_user"), TextBox).Text)
-                            Assert.False(CType(M(login, "TextBox_user"), TextBox).Enabled)
-                            CType(M(login, "Button_Logout"), Button).PerformClick()
+                            Ui.WaitFor(Function() CType(Member(login, "lblStatus"), Label).Text <> "请输入用户名和密码", 2)
+                            Assert.Equal("Pro 已经登入", CType(Member(login, "lblStatus"), Label).Text)
+                            Assert.Equal("demo", CType(Member(login, "TextBox_user"), TextBox).Text)
+                            Assert.False(CType(Member(login, "TextBox_user"), TextBox).Enabled)
+                            CType(Member(login, "Button_Logout"), Button).PerformClick()
                             Assert.Equal({"", "", "", ""}, {G.UserToken, LOGIN.LastLoginUser, G.UserType, G.SelnotraUserID})
-                            Assert.Equal("已注销，请重新登录", CType(M(login, "lblStatus"), Label).Text)
-                            Assert.True(CType(M(login, "TextBox_user"), TextBox).Enabled)
+                            Assert.Equal("已注销，请重新登录", CType(Member(login, "lblStatus"), Label).Text)
+                            Assert.True(CType(Member(login, "TextBox_user"), TextBox).Enabled)
                             login.Close()
                         End Sub)
     End Sub
@@ -75,11 +68,11 @@ Public Class WindowTests
         Cad.WithCad({}, Sub(app)
                             Dim login As New LOGIN()
                             login.Show()
-                            Dim status = CType(M(login, "lblStatus"), Label), sure = CType(M(login, "Button_Vault_Sure"), Button)
-                            CType(M(login, "TextBox_user"), TextBox).Text = "demo"
+                            Dim status = CType(Member(login, "lblStatus"), Label), sure = CType(Member(login, "Button_Vault_Sure"), Button)
+                            CType(Member(login, "TextBox_user"), TextBox).Text = "demo"
                             sure.PerformClick()
                             Assert.Equal("请输入用户名和密码", status.Text)
-                            CType(M(login, "TextBox_pass"), TextBox).Text = "wrong"
+                            CType(Member(login, "TextBox_pass"), TextBox).Text = "wrong"
                             sure.PerformClick()
                             Assert.True(Ui.WaitFor(Function() status.Text.StartsWith("登录失败")))
                             Assert.Contains("用户名或密码错误", status.Text)
@@ -109,7 +102,7 @@ Public Class WindowTests
     End Function
 
     Private Shared Sub Click(f As Form, name As String)
-        CType(M(f, name), Button).PerformClick()
+        CType(Member(f, name), Button).PerformClick()
     End Sub
 
     <Fact>
@@ -118,14 +111,14 @@ Public Class WindowTests
         Cad.WithCad({}, Sub(app)
                             SignIn()
                             Dim f = NewFileWindow(Path.Combine(folder, "config.ini"))
-                            CType(M(f, "RadioButtonSheetMetal"), RadioButton).Checked = True
-                            CType(M(f, "Thickness_TextBox"), TextBox).Text = "3"
-                            Dim no = CType(M(f, "TextBoxPartNo"), TextBox)
+                            CType(Member(f, "RadioButtonSheetMetal"), RadioButton).Checked = True
+                            CType(Member(f, "Thickness_TextBox"), TextBox).Text = "3"
+                            Dim no = CType(Member(f, "TextBoxPartNo"), TextBox)
                             Click(f, "GetPartNo")
                             Assert.True(Ui.WaitFor(Function() no.Text.StartsWith("P-")))
-                            Assert.False(CType(M(f, "GetPartNo"), Button).Enabled)
+                            Assert.False(CType(Member(f, "GetPartNo"), Button).Enabled)
                             Dim number = no.Text
-                            CType(M(f, "TextBoxDescription"), TextBox).Text = "底板"
+                            CType(Member(f, "TextBoxDescription"), TextBox).Text = "底板"
                             StandIn.Host.FileAnswers.Enqueue(folder)
                             Click(f, "ButtonCreate")
                             Assert.True(Ui.WaitFor(Function() f.IsDisposed))
@@ -148,8 +141,8 @@ Public Class WindowTests
                             Dim f = NewFileWindow(config)
                             Assert.Equal({"当前为离线模式，无法获取PartNo。"}, Ui.Answering(Sub() Click(f, "GetPartNo")))
                             SignIn()
-                            CType(M(f, "RadioButtonWeldment"), RadioButton).Checked = True
-                            Dim no = CType(M(f, "TextBoxPartNo"), TextBox)
+                            CType(Member(f, "RadioButtonWeldment"), RadioButton).Checked = True
+                            Dim no = CType(Member(f, "TextBoxPartNo"), TextBox)
                             Click(f, "GetPartNo")
                             Assert.True(Ui.WaitFor(Function() no.Text.StartsWith("A-")))
                             Dim number = no.Text
@@ -165,29 +158,29 @@ Public Class WindowTests
                             Task.Run(Function() DORDERIXModule.CallRecycleApiAsync(number)).Wait()
 
                             f = NewFileWindow(config)
-                            CType(M(f, "RadioButtonWeldment"), RadioButton).Checked = True
+                            CType(Member(f, "RadioButtonWeldment"), RadioButton).Checked = True
                             StandIn.Host.FileAnswers.Enqueue(Path.Combine(folder, "W.iam"))
                             Click(f, "ButtonCreate")
                             Assert.True(Ui.WaitFor(Function() f.IsDisposed))
                             Assert.Equal("{28EC8354-9024-440F-A8A2-0E0E55D635B0}", app.ActiveDocument.SubType)
 
                             f = NewFileWindow(config)
-                            CType(M(f, "RadioButtonCustomTemplate"), RadioButton).Checked = True
-                            Assert.True(CType(M(f, "TextBoxPartTemplate"), TextBox).Enabled AndAlso CType(M(f, "GroupBoxTemplatePath"), GroupBox).Visible)
-                            CType(M(f, "RadioButtonAssembly"), RadioButton).Checked = True
-                            CType(M(f, "TextBoxAssemblyTemplate"), TextBox).Text = Path.Combine(folder, "none.iam")
+                            CType(Member(f, "RadioButtonCustomTemplate"), RadioButton).Checked = True
+                            Assert.True(CType(Member(f, "TextBoxPartTemplate"), TextBox).Enabled AndAlso CType(Member(f, "GroupBoxTemplatePath"), GroupBox).Visible)
+                            CType(Member(f, "RadioButtonAssembly"), RadioButton).Checked = True
+                            CType(Member(f, "TextBoxAssemblyTemplate"), TextBox).Text = Path.Combine(folder, "none.iam")
                             Assert.Equal({"模板文件不存在: " & Path.Combine(folder, "none.iam")}, Ui.Answering(Sub() Click(f, "ButtonCreate")))
-                            CType(M(f, "RadioButtonPart"), RadioButton).Checked = True
+                            CType(Member(f, "RadioButtonPart"), RadioButton).Checked = True
                             Dim custom = Path.Combine(folder, "ZB-002 立柱.ipt")
-                            CType(M(f, "TextBoxPartTemplate"), TextBox).Text = custom
-                            CType(M(f, "CheckBoxAsFileName"), CheckBox).Checked = False
+                            CType(Member(f, "TextBoxPartTemplate"), TextBox).Text = custom
+                            CType(Member(f, "CheckBoxAsFileName"), CheckBox).Checked = False
                             StandIn.Host.FileAnswers.Enqueue(Path.Combine(folder, "P.ipt"))
                             Click(f, "ButtonCreate")
                             Assert.True(Ui.WaitFor(Function() f.IsDisposed))
                             Assert.Equal("ZB-002", app.ActiveDocument.PropertySets.Item("Inventor User Defined Properties").Item("代号").Value)
                             f = NewFileWindow(config)
-                            Assert.Equal(custom, CType(M(f, "TextBoxPartTemplate"), TextBox).Text)
-                            Assert.Equal(Path.Combine(app.FileOptions.TemplatesPath, "Weldment.iam"), CType(M(f, "TextBoxWeldmentTemplate"), TextBox).Text)
+                            Assert.Equal(custom, CType(Member(f, "TextBoxPartTemplate"), TextBox).Text)
+                            Assert.Equal(Path.Combine(app.FileOptions.TemplatesPath, "Weldment.iam"), CType(Member(f, "TextBoxWeldmentTemplate"), TextBox).Text)
                             f.Close()
                             G.UserToken = ""
                         End Sub)
@@ -199,16 +192,16 @@ Public Class WindowTests
         Cad.WithCad({Path.Combine(folder, "ZB-100 机架.idw")}, Sub(app)
                             Dim f As New BOM_MXL_SYN_Form()
                             f.Show()
-                            Dim state = CType(M(f, "state_TextBox"), TextBox)
-                            Assert.Equal({"ZB-100 机架", "服务器中不存在此明细"}, {CType(M(f, "zhudaihao_TextBox"), TextBox).Text, state.Text})
+                            Dim state = CType(Member(f, "state_TextBox"), TextBox)
+                            Assert.Equal({"ZB-100 机架", "服务器中不存在此明细"}, {CType(Member(f, "zhudaihao_TextBox"), TextBox).Text, state.Text})
                             Click(f, "GetMX_Button")
-                            Dim grid = CType(M(f, "MxbDataGridView"), DataGridView)
+                            Dim grid = CType(Member(f, "MxbDataGridView"), DataGridView)
                             Dim rows = grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow)
                             Assert.Equal({"1 ZB-001 底板 1", "2 ZB-010 支架 2"}, rows.Select(Function(r) $"{r.Cells("xuhao").Value} {r.Cells("daihao").Value} {r.Cells("mingcheng").Value} {r.Cells("shuliang").Value}"))
                             Assert.Equal({"成功发送到服务器"}, Ui.Answering(Sub() Click(f, "Send_singleMX_Button")))
                             Dim model = Path.Combine(folder, "ZB-100 机架.iam")
                             Assert.Equal({"服务器中已存在此明细", "否"}, {state.Text, DORDERIXModule.Check_zhumx_state(model, "ZB-100").zhankai})
-                            CType(M(f, "zhankai_CheckBox"), CheckBox).Checked = True
+                            CType(Member(f, "zhankai_CheckBox"), CheckBox).Checked = True
                             Assert.Equal(1, Ui.Answering(Sub() Click(f, "Send_singleMX_Button"), DialogResult.No).Count)
                             Assert.Equal("否", DORDERIXModule.Check_zhumx_state(model, "ZB-100").zhankai)
                             Assert.Equal(2, Ui.Answering(Sub() Click(f, "Send_singleMX_Button"), DialogResult.Yes, DialogResult.OK).Count)
