@@ -35,18 +35,8 @@ End Class
 ''' BOM中的子装配体及其子明细
 ''' </summary>
 Public Class ExpandableMX
-    Public xuhao As String
-    Public liaohao As String
-    Public daihao As String
-    Public mingcheng As String
-    Public shuliang As String
-    Public cailiao As String
-    Public weight As String
-    Public beizhu As String
-    Public path As String
+    Inherits ZiMingxi
     Public idw As String
-    Public state As String
-    Public zhankai As String
     Public adtime As String
     Public childlist As List(Of ZiMingxi)
 End Class
@@ -55,18 +45,8 @@ End Class
 ''' 明细表中可展开的行，childlist为子行的序号
 ''' </summary>
 Public Class ExpandableMingxi
-    Public xuhao As String
-    Public liaohao As String
-    Public daihao As String
-    Public mingcheng As String
-    Public shuliang As String
-    Public cailiao As String
-    Public weight As String
-    Public beizhu As String
-    Public path As String
+    Inherits ZiMingxi
     Public idw As String
-    Public state As String
-    Public zhankai As String
     Public adtime As String
     Public childlist As List(Of String)
 End Class
