@@ -551,9 +551,7 @@ Partial Public Class DORDERIXForm
         Dim odoc As Inventor.Document
         odoc = g_inventorApplication.ActiveDocument
 
-        ' Unlike the other write buttons, this one writes to TheFocusDoc, not to the active
-        ' document fetched just above.
-        WriteDateToDocument(TheFocusDoc, "biaozhu")
+        WriteDateToDocument(odoc, "biaozhu")
 
         OnlyWriteBiaoZhuButton.Visible = False
     End Sub

@@ -161,13 +161,13 @@ Public Class PanelTests
             Find(Of Control)("DaihaoTextBox").Focus()
             Assert.Equal({Ask & "ZB-001 底板"}, Click("OnlyWriteDaihaoButton", DialogResult.Yes))
             Assert.Equal({"x", "底板", "t2/Q235B"}, {Prop(app, "ZB-001 底板.ipt", "代号"), Prop(app, "ZB-001 底板.ipt", "名称"), Prop(app, "ZB-001 底板.ipt", "规格材料")})
-            ' 规格材料's write button writes TheFocusDoc: from a drawing, its model, even with a balloon selected
+            ' 规格材料's write button, like the others, writes the selection of the active document: on a drawing, the balloon's part
             app.Docs.Open(Path.Combine(f, "ZB-100 机架.idw"), True)
             Window.SelectObjects("球标 1 → ZB-001 底板.ipt")
-            Find(Of Control)("BiaozhuTextBox").Text = "焊接组件"
+            Find(Of Control)("BiaozhuTextBox").Text = "t3/Q235B"
             Find(Of Control)("BiaozhuTextBox").Focus()
-            Assert.Equal({Ask & "ZB-100 机架"}, Click("OnlyWriteBiaoZhuButton", DialogResult.Yes))
-            Assert.Equal({"焊接组件", "t2/Q235B"}, {Prop(app, "ZB-100 机架.iam", "规格材料"), Prop(app, "ZB-001 底板.ipt", "规格材料")})
+            Assert.Equal({Ask & "ZB-001 底板"}, Click("OnlyWriteBiaoZhuButton", DialogResult.Yes))
+            Assert.Equal({"t3/Q235B", "...请尝试提取..."}, {Prop(app, "ZB-001 底板.ipt", "规格材料"), Prop(app, "ZB-100 机架.iam", "规格材料")})
         End Sub)
     End Sub
 
