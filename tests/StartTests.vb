@@ -102,6 +102,8 @@ Public Class StartTests
                                 Window.ClickButton("打开目录")
                                 Assert.True(Ui.WaitFor(Function() File.Exists(log) AndAlso File.ReadAllText(log).EndsWith(vbLf)))
                                 Assert.Equal({"/select," & part}, File.ReadAllLines(log))
+                                Window.CloseButton.PerformClick()
+                                Assert.Contains("打印A4", Window.ButtonNames)
                             End Sub)
         Finally
             Environment.SetEnvironmentVariable("SELNOTRA_EXPLORER_LOG", previous)

@@ -20,6 +20,9 @@ Namespace StandIn
     Private ReadOnly _docks As New Panel With {.Dock = DockStyle.Fill}
     Private _shownDocs As New List(Of Inventor.Document)
     Private _selected As New List(Of Object)
+    ''' <summary>The document the object list shows, and the lines it shows for it.</summary>
+    Private _shownDoc As Inventor.Document, _shownLines As New List(Of String)
+    Private ReadOnly _follow As New System.Windows.Forms.Timer With {.Interval = 300}
     Private _quiet As Boolean, _ribbonDirty As Boolean = True
     ''' <summary>The add-in, deactivated when the window closes.</summary>
     Public Property AddIn As Inventor.ApplicationAddInServer
@@ -49,7 +52,12 @@ Namespace StandIn
       AddHandler ObjectList.KeyDown, Sub(s, e) If e.KeyCode = Keys.Escape Then ObjectList.ClearSelected()
       AddHandler _app.UI.Changed, AddressOf RibbonChanged
       ' A document opened from another thread (the add-in's background jobs) is listed on the window's own.
-      AddHandler _app.Docs.ListChanged, Sub() If InvokeRequired Then BeginInvoke(New MethodInvoker(AddressOf RefreshDocuments)) Else RefreshDocuments()
+      AddHandler _app.Docs.ListChanged, Sub() If InvokeRequired Then BeginInvoke(New MethodInvoker(AddressOf DocumentsChanged)) Else DocumentsChanged()
+      ' The object list shows the active document as it is now, with what the add-in changed in it.
+      ObjectList.FormattingEnabled = True
+      AddHandler ObjectList.Format, Sub(s, e) e.Value = Line(e.ListItem)
+      AddHandler _follow.Tick, Sub() If Not IsDisposed AndAlso _shownDoc IsNot Nothing AndAlso Not Selection.Selectables(_shownDoc).Select(AddressOf Line).SequenceEqual(_shownLines) Then RefreshObjects()
+      _follow.Start()
       AddHandler _app.Docs.Activated, Sub(d) RefreshAll()
       _app.Window = Me
       RefreshAll()
@@ -179,6 +187,12 @@ Namespace StandIn
       RibbonBar.ResumeLayout()
     End Sub
 
+    ''' <summary>The list changed; when that leaves another document active (none, after closing the last one), the ribbon and objects follow.</summary>
+    Private Sub DocumentsChanged()
+      RefreshDocuments()
+      If _app.Docs.Active IsNot _shownDoc Then RefreshRibbon() : RefreshObjects()
+    End Sub
+
     Private Sub RefreshDocuments()
       If IsDisposed Then Return
       _quiet = True
@@ -211,9 +225,18 @@ Namespace StandIn
         Next
       End If
       ObjectList.EndUpdate()
+      _shownDoc = doc
+      _shownLines = ObjectList.Items.Cast(Of Object).Select(AddressOf Line).ToList()
       _objectsTitle.Text = If(doc Is Nothing, "No document", "Selectable objects of " & doc.DisplayName)
       _quiet = False
     End Sub
+
+    ''' <summary>An object's line in the list: its name, and a component's colour.</summary>
+    Private Shared Function Line(o As Object) As String
+      Dim c = TryCast(o, Inventor.ComponentOccurrence)
+      Dim look = If(c Is Nothing, Nothing, TryCast(c.Appearance, StandInAsset))
+      Return o.ToString() & If(look Is Nothing, "", " [" & Convert.ToString(look.Color) & "]")
+    End Function
 
     Private Shared Function IsVisible(doc As Inventor.Document) As Boolean
       Try
@@ -266,6 +289,7 @@ Namespace StandIn
     End Sub
 
     Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)
+      _follow.Stop()
       Dim server = AddIn
       AddIn = Nothing
       If server IsNot Nothing Then Guard(AddressOf server.Deactivate)

@@ -21,8 +21,18 @@ Namespace StandIn
       UI = New UIManager(Me)
       Commands = New CommandMgr(Me)
       Docs = New StandInDocuments(Me)
-      AddHandler Docs.Activating, Sub(d) AppEvents.Raise(d, Inventor.EventTimingEnum.kBefore, _transientObjects.CreateNameValueMap())
-      AddHandler Docs.Activated, Sub(d) AppEvents.Raise(d, Inventor.EventTimingEnum.kAfter, _transientObjects.CreateNameValueMap())
+      AddHandler Docs.Activating, Sub(d) RaiseActivate(d, Inventor.EventTimingEnum.kBefore)
+      AddHandler Docs.Activated, Sub(d) RaiseActivate(d, Inventor.EventTimingEnum.kAfter)
+    End Sub
+
+    ''' <summary>OnActivateDocument; an add-in handler that fails goes to the status line, and the activation goes on.</summary>
+    Private Sub RaiseActivate(d As Inventor.Document, timing As Inventor.EventTimingEnum)
+      Try
+        AppEvents.Raise(d, timing, _transientObjects.CreateNameValueMap())
+      Catch ex As Exception
+        Status("Error: " & ex.Message)
+        Console.Error.WriteLine(ex.ToString())
+      End Try
     End Sub
 
     ''' <summary>Writes text to the main window's status line.</summary>

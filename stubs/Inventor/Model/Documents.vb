@@ -119,8 +119,11 @@ Namespace StandIn
     ''' <summary>Closing: a document another open one references stays loaded, invisible; unreferenced invisible ones go.</summary>
     Friend Sub Remove(d As StandInDocument)
       If docs.Any(Function(o) o IsNot d AndAlso o.DirectRefs().Contains(d)) Then d.Visible = False Else docs.Remove(d)
+      ' The active document goes before the list changes, so that the list's listeners see none.
+      Dim wasActive = activeDoc Is d
+      If wasActive Then activeDoc = Nothing
       Prune()
-      If activeDoc Is d OrElse (activeDoc IsNot Nothing AndAlso Not docs.Contains(activeDoc)) Then
+      If wasActive OrElse (activeDoc IsNot Nothing AndAlso Not docs.Contains(activeDoc)) Then
         activeDoc = Nothing
         Dim nxt = docs.LastOrDefault(Function(o) o.Visible)
         If nxt IsNot Nothing Then Activate(nxt)
