@@ -283,8 +283,7 @@ Namespace StandIn
       Try
         action()
       Catch ex As Exception
-        SetStatus("Error: " & ex.Message)
-        Console.Error.WriteLine(ex.ToString())
+        _app.Report(ex)
       End Try
     End Sub
 

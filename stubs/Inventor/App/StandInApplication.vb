@@ -30,9 +30,14 @@ Namespace StandIn
       Try
         AppEvents.Raise(d, timing, _transientObjects.CreateNameValueMap())
       Catch ex As Exception
-        Status("Error: " & ex.Message)
-        Console.Error.WriteLine(ex.ToString())
+        Report(ex)
       End Try
+    End Sub
+
+    ''' <summary>A failure the program goes on from: on the status line, in full on standard error.</summary>
+    Public Sub Report(ex As Exception)
+      Status("Error: " & ex.Message)
+      Console.Error.WriteLine(ex.ToString())
     End Sub
 
     ''' <summary>Writes text to the main window's status line.</summary>
