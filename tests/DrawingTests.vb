@@ -28,7 +28,7 @@ Public Class DrawingTests
                             CType(f, StandIn.PickDialog).Cancel()
                         End Try
                     ElseIf f.GetType().Name = "MessageBoxForm" Then
-                        seen.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+                        seen.Add(CStr(Member(f, "msgbox_text")))
                         f.DialogResult = DialogResult.OK
                     ElseIf f.GetType() Is GetType(Form) Then ' Mono's InputBox
                         seen.Add(f.Controls.OfType(Of Label)().First().Text)

@@ -253,7 +253,7 @@ Public Class PanelTests
             Assert.Equal("Q235B", Find(Of Control)("CailiaoTextBox").Text)
             Assert.True(chooser.IsDisposed)
             Find(Of Control)("CailiaoTextBox").Text = "45"
-            GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Find(Of Control)("Label3"), {EventArgs.Empty})
+            Ui.Click(Find(Of Control)("Label3"))
             Assert.Equal("Q235B", Find(Of Control)("CailiaoTextBox").Text)
         End Sub)
     End Sub

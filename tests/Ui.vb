@@ -73,8 +73,7 @@ Public Module Ui
         AddHandler timer.Tick, Sub()
                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
                                        If f.Modal AndAlso f.GetType().Name = "MessageBoxForm" Then
-                                           Dim field = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                                           texts.Add(CStr(field.GetValue(f)))
+                                           texts.Add(CStr(Member(f, "msgbox_text")))
                                            f.DialogResult = If(answers.Length = 0, DialogResult.OK, answers(Math.Min(texts.Count, answers.Length) - 1))
                                        End If
                                    Next
