@@ -155,6 +155,9 @@ Partial Public Class DORDERIXForm
                                               If one_is_selected Then
                                                   Select Case odoc.DocumentType
                                                       Case DocumentTypeEnum.kDrawingDocumentObject
+                                                          ' A drawing with no model view references nothing,
+                                                          ' and the panel keeps what it shows, as on activation.
+                                                          If odoc.ReferencedDocuments.Count = 0 Then Exit Select
                                                           Dim odrawdoc As Document
                                                           ' For a drawing the panel shows the first referenced
                                                           ' model, matching what activation loads.
@@ -182,6 +185,7 @@ Partial Public Class DORDERIXForm
                                                   If sel(1).Type <> ObjectTypeEnum.kComponentOccurrenceObject And sel(1).Type <> ObjectTypeEnum.kComponentOccurrenceProxyObject And sel(1).Type <> ObjectTypeEnum.kBalloonObject Then
                                                       Select Case odoc.DocumentType
                                                           Case DocumentTypeEnum.kDrawingDocumentObject
+                                                              If odoc.ReferencedDocuments.Count = 0 Then Exit Select
                                                               Dim odrawdoc As Document
                                                               odrawdoc = odoc.ReferencedDocuments.Item(1)
                                                               ReadProToTextBox(odrawdoc)
@@ -223,6 +227,7 @@ Partial Public Class DORDERIXForm
         If sel.Count = 0 Then
             Select Case odoc.DocumentType
                 Case DocumentTypeEnum.kDrawingDocumentObject
+                    If odoc.ReferencedDocuments.Count = 0 Then Exit Select
                     Dim idwdoc As Document
                     idwdoc = odoc.ReferencedDocuments.Item(1)
                     ReadProToTextBox(idwdoc)
@@ -322,6 +327,10 @@ Partial Public Class DORDERIXForm
                 ' Both Ifs test the SelectSet count, so a drawing selection that is neither empty
                 ' nor a single balloon writes nothing.
                 If sel.Count = 0 Then
+                    If odoc.ReferencedDocuments.Count = 0 Then
+                        MsgBox("工程图中没有模型。")
+                        Exit Sub
+                    End If
                     Dim idwdoc As Document
                     idwdoc = odoc.ReferencedDocuments.Item(1)
                     '询问参项是否修改内容，选择是函数继续，否则直接退出

@@ -44,9 +44,13 @@ Partial Public Class DORDERIXForm
                 SetToTextBox(odoc, InfoType)
             Case Inventor.DocumentTypeEnum.kDrawingDocumentObject
                 If oSelSet.Count = 0 Then
+                    If odoc.ReferencedDocuments.Count = 0 Then
+                        MsgBox("工程图中没有模型。")
+                        Exit Sub
+                    End If
                     Dim oTargetDoc As Inventor.Document
                     ' Inventor collections are 1-based, so this is the first model the drawing
-                    ' references. A drawing with no references fails here.
+                    ' references.
                     oTargetDoc = odoc.ReferencedDocuments(1)
                     SetToTextBox(oTargetDoc, InfoType)
                 End If
@@ -404,7 +408,14 @@ Partial Public Class DORDERIXForm
         If odoc.DocumentType <> Inventor.DocumentTypeEnum.kDrawingDocumentObject Then
             Exit Sub
         End If
+        If TheFocusDoc Is Nothing Then
+            Exit Sub
+        End If
         If TheFocusDoc.DocumentType = Inventor.DocumentTypeEnum.kDrawingDocumentObject Then
+            If odoc.ReferencedDocuments.Count = 0 Then
+                MsgBox("工程图中没有模型。")
+                Exit Sub
+            End If
             Dim TargetDoc As Inventor.Document
             TargetDoc = odoc.ReferencedDocuments(1)
 
@@ -425,6 +436,9 @@ Partial Public Class DORDERIXForm
         If g_inventorApplication.Documents.Count = 0 Then
             MsgBox("请打开文档")
             OnlySheJiButton.Visible = False
+            Exit Sub
+        End If
+        If TheFocusDoc Is Nothing Then
             Exit Sub
         End If
 
@@ -733,18 +747,22 @@ Partial Public Class DORDERIXForm
         ' changed, and only then is the parts list regenerated.
         DORDERIXModule.TitleBlock_StylesCopy()
         DORDERIXModule.Changeidwstyle()
-        ' From here on, any error is skipped silently, so the completion message below appears
-        ' even if parts-list generation or the deletion fails.
-        On Error Resume Next
+        ' From here on, a failing step skips to the message below instead of the completion
+        ' message.
+        On Error GoTo Failed
         DORDERIXModule.shengchenmingxi()
         Dim oD As Inventor.DrawingDocument
         oD = g_inventorApplication.ActiveDocument
 
         Dim oS As Inventor.Sheet
         oS = oD.ActiveSheet
-        ' Item(1) is the first parts list on the active sheet. Only that one is removed.
-        oS.PartsLists.Item(1).Delete()
+        ' Item(1) is the first parts list on the active sheet, the old one beside the new one.
+        ' Only that one is removed.
+        If oS.PartsLists.Count > 1 Then oS.PartsLists.Item(1).Delete()
         MsgBox("更新完成！")
+        Exit Sub
+Failed:
+        MsgBox("更新失败：" & Err.Description)
     End Sub
 
     Private Sub PartsList_Out_Button_Click(sender As Object, e As EventArgs) Handles PartsList_Out_Button.Click

@@ -6,7 +6,7 @@ Partial Public Class DORDERIXForm
 
     Private Sub Current_pl_Button_Click(sender As Object, e As EventArgs) Handles Current_pl_Button.Click
         Dim oDrawDoc As Document = g_inventorApplication.ActiveDocument
-        If oDrawDoc.DocumentType <> DocumentTypeEnum.kDrawingDocumentObject Then
+        If oDrawDoc Is Nothing OrElse oDrawDoc.DocumentType <> DocumentTypeEnum.kDrawingDocumentObject Then
             MsgBox("The Selected document Is Not a drawing document please select a drawing document And continue", , "Edit Revision Table  Column Width:")
             Return
         End If
@@ -47,7 +47,7 @@ Partial Public Class DORDERIXForm
 
     Private Sub Apply_pl_Button_Click(sender As Object, e As EventArgs) Handles Apply_pl_Button.Click
         Dim oDrawDoc As Document = g_inventorApplication.ActiveDocument
-        If oDrawDoc.DocumentType <> DocumentTypeEnum.kDrawingDocumentObject Then
+        If oDrawDoc Is Nothing OrElse oDrawDoc.DocumentType <> DocumentTypeEnum.kDrawingDocumentObject Then
             MsgBox("The Selected document Is Not a drawing document please select a drawing document And continue", , "Edit Revision Table  Column Width:")
             Return
         End If
@@ -377,7 +377,7 @@ Partial Public Class DORDERIXForm
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Dim oDrawDoc As Document = g_inventorApplication.ActiveDocument
-        If oDrawDoc.DocumentType <> DocumentTypeEnum.kDrawingDocumentObject Then
+        If oDrawDoc Is Nothing OrElse oDrawDoc.DocumentType <> DocumentTypeEnum.kDrawingDocumentObject Then
             MsgBox("The Selected document Is Not a drawing document please select a drawing document And continue", , "Edit Revision Table  Column Width:")
             Return
         End If

@@ -219,6 +219,10 @@ Public Class DrawingTests
                                app.Docs.Open(Path.Combine(folder, "ZB-002 立柱.ipt"), True)
                                Const notDrawing = "The Selected document Is Not a drawing document please select a drawing document And continue"
                                Assert.Equal({notDrawing, notDrawing, notDrawing}, Dialogs(Sub() Array.ForEach({"Current_pl_Button", "Apply_pl_Button", "Button1"}, AddressOf Click)))
+                               For Each d In app.Docs.All.ToList()
+                                   app.Docs.CloseDocument(d)
+                               Next
+                               Assert.Equal({notDrawing, notDrawing, notDrawing}, Dialogs(Sub() Array.ForEach({"Current_pl_Button", "Apply_pl_Button", "Button1"}, AddressOf Click)))
                            End Sub)
     End Sub
 

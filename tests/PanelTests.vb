@@ -241,6 +241,21 @@ Public Class PanelTests
     End Sub
 
     <Fact>
+    Public Sub A_drawing_without_a_model_says_so_or_keeps_the_boxes()
+        Dim d = Save(Cad.Samples(), "D-3 空图.idw", "<drawing><sheet name=""图纸:1"" width=""42"" height=""29.7""><dimension value=""100""/></sheet></drawing>")
+        Cad.WithCad({d}, Sub(app)
+            Fill("x")
+            Assert.Equal({"工程图中没有模型。", "工程图中没有模型。"}, Click("Write_Button").Concat(Click("OpenModelButton")))
+            Window.SelectObjects("尺寸 100")
+            Assert.True(Ui.WaitFor(Function() Cad.Panel.one_is_selected))
+            Window.SelectObjects()
+            Assert.True(Ui.WaitFor(Function() Not Cad.Panel.one_is_selected, 3)) ' the queued unselect ran to its end
+            Window.DoubleClickObjects()
+            Assert.Equal("x", Find(Of Control)("DaihaoTextBox").Text)
+        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Material_button_and_label_fill_the_material_box()
         Cad.WithCad({Path.Combine(Cad.Samples(), "ZB-002 立柱.ipt")}, Sub(app)
             Find(Of Control)("ChooseMaterialButton").Visible = True
