@@ -76,7 +76,15 @@ Public Class copyas
                 ' 对于非当前文档的单选情况，使用 oCompOcc
                 If oCompOcc IsNot Nothing Then
                     ProcessFileReplacement(oCompOcc, theocctobereplace_filename, newFileName, targetFolderPath)
-
+                ElseIf ChoosedFileTextBox.Text <> "" Then
+                    ' A file chosen with the file button has no occurrence to replace: it is copied
+                    ' and opened with its drawing, as the current document is.
+                    Dim originalFilePath As String = ChoosedFileTextBox.Text
+                    Dim copy_file_result As String = Copy_file(originalFilePath, newFileName, targetFolderPath)
+                    If copy_file_result <> "" Then
+                        g_inventorApplication.Documents.Open(copy_file_result, True)
+                        Task.Run(Sub() ProcessIdwFileAndDeleteSource(originalFilePath, newFileName, targetFolderPath))
+                    End If
                 End If
             End If
         End If
@@ -214,10 +222,14 @@ Public Class copyas
 
         If DeleteSourceFileCheckBox.Checked Then
             ' Deletion waits 3 seconds and is not awaited, so the form may already be closed when
-            ' it runs.
+            ' it runs; a file that cannot be deleted is reported, as a failed drawing copy is.
             Task.Run(Async Sub()
                          Await Task.Delay(3000)
-                         DeleteSource(originalFilePath_)
+                         Try
+                             DeleteSource(originalFilePath_)
+                         Catch ex As Exception
+                             MsgBox("删除源文件出现问题: " & ex.Message)
+                         End Try
                      End Sub)
         End If
 

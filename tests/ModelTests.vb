@@ -169,6 +169,46 @@ Public Class ModelTests
             Assert.True(grid.Rows.Cast(Of DataGridViewRow).All(Function(r) r.DefaultCellStyle.BackColor = Color.Green))
         End Sub)
     End Sub
+
+    <Fact>
+    Public Sub CopyDesign_copies_a_chosen_file_with_its_drawing_and_reports_a_source_it_cannot_delete()
+        Dim folder = Cad.Samples()
+        Dim chosen = Path.Combine(folder, "ZB-100 机架.iam")
+        Process.Start("chattr", $"+i ""{chosen}""").WaitForExit() ' in use: it cannot be deleted
+        Try
+            WithCad({Path.Combine(folder, "ZB-002 立柱.ipt")}, Sub(app)
+                Window.ClickButton("复制设计")
+                Dim f = Open(Of copyas)()
+                Member(f, "CopyCurrentDocCheckBox").Checked = False
+                Dim timer As New Timer With {.Interval = 50}
+                AddHandler timer.Tick, Sub()
+                                           For Each d In Application.OpenForms.Cast(Of Form).Where(Function(o) o.Modal AndAlso o.GetType().Name = "DialogForm").ToList()
+                                               d.Controls.OfType(Of ComboBox).Single(Function(c) c.Text = "").Text = chosen ' the file name box
+                                               CType(d.AcceptButton, Button).PerformClick()
+                                           Next
+                                       End Sub
+                timer.Start()
+                Press(f, "ChoosedFileButton")
+                timer.Dispose()
+                Assert.Equal(chosen, Member(f, "ChoosedFileTextBox").Text)
+                Member(f, "FileNameTextBox").Text = "ZB-200 新架"
+                Ui.Answering(Sub() Member(f, "DeleteSourceFileCheckBox").Checked = True)
+                Dim texts = Ui.Answering(Sub()
+                                             Press(f, "CopyButton")
+                                             Dim shown = Function() Application.OpenForms.Cast(Of Form).Any(Function(o) o.GetType().Name = "MessageBoxForm")
+                                             Ui.WaitFor(shown, 8) ' the source is deleted 3 s after the copy, from another thread
+                                             Ui.WaitFor(Function() Not shown())
+                                         End Sub)
+                Assert.Equal("ZB-200 新架.iam", app.Docs.Active.DisplayName)
+                Assert.Equal("ZB-200 新架.iam", XDocument.Load(Path.Combine(folder, "ZB-200 新架.idw")).Root.@model)
+                Assert.StartsWith("删除源文件出现问题: ", texts.Single())
+                Assert.True(File.Exists(chosen))
+                Assert.True(File.Exists(Path.ChangeExtension(chosen, "idw")))
+            End Sub)
+        Finally
+            Process.Start("chattr", $"-i ""{chosen}""").WaitForExit()
+        End Try
+    End Sub
 #End Region
 
 #Region "简易钣金件"
