@@ -49,8 +49,10 @@ Public Class LplateForm
 
 
         ' Suppresses Inventor prompts while the template is handled; it is set back to False on
-        ' cancel and at the end.
+        ' cancel, at the end and at Fail, where any failing step goes (the hidden part is closed
+        ' and the error shown, with this form left open).
         g_inventorApplication.SilentOperation = True
+        On Error GoTo Fail
         '/// <summary>
         '/// Open template file
         '/// </summary>
@@ -95,8 +97,8 @@ Public Class LplateForm
             .InitialDirectory = "C:\Temp"
             ' Cancel then raises an error, which the Err.Number check below catches.
             .CancelError = True
-            ' This stays in force to the end of the method, so later failures such as SaveAs or
-            ' File.Copy fall through to the next line.
+            ' Only for the dialog: after the cancel check, failures such as SaveAs or File.Copy
+            ' go to Fail again.
             On Error Resume Next
 
             '显示对话框
@@ -108,6 +110,7 @@ Public Class LplateForm
                 Return
             End If
         End With
+        On Error GoTo Fail
 
         '/// <summary>
         '/// Save file
@@ -126,6 +129,7 @@ Public Class LplateForm
 
         ' The part is closed so the drawing and the place command load the saved file from disk.
         LplateDoc.Close(True)
+        LplateDoc = Nothing '已关闭，Fail 不再关闭
 
         '/// <summary>
         '/// Start to open drawing file and replace the reference of part files
@@ -169,7 +173,11 @@ Public Class LplateForm
         g_inventorApplication.SilentOperation = False
 
         Me.Close()
-
+        Exit Sub
+Fail:
+        If LplateDoc IsNot Nothing Then LplateDoc.Close(True)
+        g_inventorApplication.SilentOperation = False
+        MsgBox("L板生成失败：" & Err.Description)
     End Sub
 
     ''' <summary>
@@ -186,6 +194,7 @@ Public Class LplateForm
 
 
         g_inventorApplication.SilentOperation = True
+        On Error GoTo Fail
         '/// <summary>
         '/// Open template file
         '/// </summary>
@@ -238,6 +247,7 @@ Public Class LplateForm
                 Return
             End If
         End With
+        On Error GoTo Fail
 
         '/// <summary>
         '/// Save file
@@ -253,6 +263,7 @@ Public Class LplateForm
         LplateDoc.SaveAs(Lplate, False)
 
         LplateDoc.Close(True)
+        LplateDoc = Nothing '已关闭，Fail 不再关闭
 
         '/// <summary>
         '/// Start to open drawing file and replace the reference of part files
@@ -287,6 +298,11 @@ Public Class LplateForm
         g_inventorApplication.Documents.Open(Lplate, True)
 
         Me.Close()
+        Exit Sub
+Fail:
+        If LplateDoc IsNot Nothing Then LplateDoc.Close(True)
+        g_inventorApplication.SilentOperation = False
+        MsgBox("L板生成失败：" & Err.Description)
     End Sub
 
 End Class

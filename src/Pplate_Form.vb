@@ -22,6 +22,7 @@ Public Class Pplate_Form
 
     Private Sub Open_Button_Click(sender As Object, e As EventArgs) Handles Open_Button.Click
         g_inventorApplication.SilentOperation = True
+        On Error GoTo Fail '任一步失败：关闭隐藏零件，提示错误，窗口不关
         Dim PpartDoc As Inventor.PartDocument
         Dim ipt_path As String = template_path & "plate.ipt" '原文件
         Dim idw_path = template_path & "plate.idw" '源.idw文件
@@ -46,8 +47,7 @@ Public Class Pplate_Form
         ' below relies on.
         Filedialog.CancelError = True
 
-        ' This stays in effect to the end of the Sub, so any later failing call also moves on to
-        ' the next line.
+        ' Only for the dialog: after the cancel check, a failing step goes to Fail again.
         On Error Resume Next '如果选择“取消”，则关闭对话框且不进行任何操作
         Filedialog.ShowSave()
 
@@ -56,17 +56,19 @@ Public Class Pplate_Form
             PpartDoc.Close(True)
             g_inventorApplication.SilentOperation = False
         Else
+            On Error GoTo Fail
             If Filedialog.FileName <> "" Then
                 Dim savepath = Filedialog.FileName
                 ' Update rebuilds the part with the new parameters before it is written.
                 PpartDoc.Update()
                 PpartDoc.SaveAs(savepath, False)
                 PpartDoc.Close(True)
+                PpartDoc = Nothing '已关闭，Fail 不再关闭
                 If IDW_CheckBox.Checked = True Then '同时生成工程图
                     ' For example plate1.ipt gives plate1.idw in the same folder.
                     Dim iedw_FilePath As String = Path.ChangeExtension(savepath, ".idw") '同路径下修改后缀
                     ' File.Copy does not overwrite, so an existing drawing with that name raises
-                    ' an error.
+                    ' an error, which goes to Fail and leaves that drawing as it is.
                     File.Copy(idw_path, iedw_FilePath) '复制文件
                     '如果有未解决文件，直接采用New选项生成idw，然后选择
 
@@ -91,6 +93,11 @@ Public Class Pplate_Form
                 Me.Close() '关闭窗口
             End If
         End If
+        Exit Sub
+Fail:
+        If PpartDoc IsNot Nothing Then PpartDoc.Close(True)
+        g_inventorApplication.SilentOperation = False
+        MsgBox("平板生成失败：" & Err.Description)
     End Sub
 
     Private Sub Insert_Button_Click(sender As Object, e As EventArgs) Handles Insert_Button.Click
@@ -104,6 +111,7 @@ Public Class Pplate_Form
             Else
                 '基于plate模板新建零件，设置元件参数，并保存到路径
                 g_inventorApplication.SilentOperation = True ' 静默操作，无提示
+                On Error GoTo Fail '任一步失败：关闭隐藏零件，提示错误，窗口不关
                 Dim PpartDoc As Inventor.PartDocument
                 Dim ipt_path As String = template_path & "plate.ipt" '原文件
                 Dim idw_path = template_path & "plate.idw" '源.idw文件
@@ -129,11 +137,13 @@ Public Class Pplate_Form
                     PpartDoc.Close(True)
                     g_inventorApplication.SilentOperation = False
                 Else
+                    On Error GoTo Fail
                     If Filedialog.FileName <> "" Then
                         Dim savepath = Filedialog.FileName
                         PpartDoc.Update()
                         PpartDoc.SaveAs(savepath, False)
                         PpartDoc.Close(True)
+                        PpartDoc = Nothing '已关闭，Fail 不再关闭
                         If IDW_CheckBox.Checked = True Then '同时生成工程图
                             Dim iedw_FilePath As String = Path.ChangeExtension(savepath, ".idw") '同路径下修改后缀
                             File.Copy(idw_path, iedw_FilePath) '复制文件
@@ -164,6 +174,11 @@ Public Class Pplate_Form
                         Me.Close() '关闭窗口
                     End If
                 End If
+                Exit Sub
+Fail:
+                If PpartDoc IsNot Nothing Then PpartDoc.Close(True)
+                g_inventorApplication.SilentOperation = False
+                MsgBox("平板生成失败：" & Err.Description)
             End If
 
         End If

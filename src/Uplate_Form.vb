@@ -23,6 +23,9 @@ Public Class Uplate_Form
     Private Sub Open_Button_Click(sender As Object, e As EventArgs) Handles Open_Button.Click
         ' Suppresses Inventor prompts while the part and drawing are being generated.
         g_inventorApplication.SilentOperation = True
+        ' Any failing step goes to Fail: the hidden part is closed, prompts come back on and the
+        ' error is shown, with this form left open.
+        On Error GoTo Fail
         Dim oPartTemplate As String
         Dim oPartDoc As PartDocument
         oPartTemplate = template_path & "Uplate.ipt"
@@ -49,9 +52,8 @@ Public Class Uplate_Form
         partdoc_filename.DialogTitle = "保存U型板为"
         partdoc_filename.InitialDirectory = "C:\Temp"
         partdoc_filename.CancelError = True
-        ' From here to the end of the procedure, any failing step is skipped and the next one
-        ' runs. Because CancelError is True, cancelling the save dialog raises an error, which the
-        ' Err.Number check below catches.
+        ' Because CancelError is True, cancelling the save dialog raises an error, which the
+        ' Err.Number check below catches; after it, a failing step goes to Fail again.
         On Error Resume Next
         partdoc_filename.ShowSave()
 
@@ -61,6 +63,7 @@ Public Class Uplate_Form
             g_inventorApplication.SilentOperation = False
             Exit Sub
         End If
+        On Error GoTo Fail
 
         If partdoc_filename.FileName = "" Then Exit Sub
         Dim ipt_filepath As String
@@ -71,6 +74,7 @@ Public Class Uplate_Form
         ' prompt.
         oPartDoc.SaveAs(ipt_filepath, False)
         oPartDoc.Close(True)
+        oPartDoc = Nothing '已关闭，Fail 不再关闭
 
         '如果勾选生成idw
         If IDW_CheckBox.Checked Then
@@ -106,6 +110,11 @@ Public Class Uplate_Form
 
 
         Me.Close()
+        Exit Sub
+Fail:
+        If oPartDoc IsNot Nothing Then oPartDoc.Close(True)
+        g_inventorApplication.SilentOperation = False
+        MsgBox("U型板生成失败：" & Err.Description)
     End Sub
 
     Private Sub Insert_Button_Click(sender As Object, e As EventArgs) Handles Insert_Button.Click
@@ -122,6 +131,7 @@ Public Class Uplate_Form
         End If
 
         g_inventorApplication.SilentOperation = True
+        On Error GoTo Fail
 
         Dim oPartTemplate As String
         Dim oPartDoc As PartDocument
@@ -155,6 +165,7 @@ Public Class Uplate_Form
             g_inventorApplication.SilentOperation = False
             Exit Sub
         End If
+        On Error GoTo Fail
 
         If partdoc_filename.FileName = "" Then Exit Sub
         Dim ipt_filepath As String
@@ -163,6 +174,7 @@ Public Class Uplate_Form
         oPartDoc.Update()
         oPartDoc.SaveAs(ipt_filepath, False)
         oPartDoc.Close(True)
+        oPartDoc = Nothing '已关闭，Fail 不再关闭
 
 
         '如果勾选生成idw
@@ -199,6 +211,11 @@ Public Class Uplate_Form
         g_inventorApplication.SilentOperation = False
 
         Me.Close()
+        Exit Sub
+Fail:
+        If oPartDoc IsNot Nothing Then oPartDoc.Close(True)
+        g_inventorApplication.SilentOperation = False
+        MsgBox("U型板生成失败：" & Err.Description)
     End Sub
 
 End Class

@@ -272,6 +272,87 @@ Public Class ModelTests
             Assert.False(File.Exists(Path.Combine(folder, "P-1 平板.idw")))
         End Sub)
     End Sub
+
+    ''' <summary>A plate form's button that fails: one message with the form's prefix and the error, the form stays open, no hidden part stays, prompts are back on, nothing is opened or placed.</summary>
+    Private Shared Sub Fails(app As StandIn.StandInApplication, asm As String, form As Form, button As String, prefix As String, [error] As String)
+        Dim docs = app.Docs.All.Select(Function(d) d.DisplayName).ToArray()
+        Dim occs = Occurrences(app, asm)
+        Dim texts = Ui.Answering(Sub() Press(form, button))
+        Assert.Equal(1, texts.Count)
+        Assert.StartsWith(prefix, texts(0))
+        Assert.Contains([error], texts(0))
+        Assert.False(form.IsDisposed)
+        Assert.Equal(docs, app.Docs.All.Select(Function(d) d.DisplayName).ToArray())
+        Assert.Equal("ZB-100 机架.iam", app.Docs.Active.DisplayName)
+        Assert.Equal(occs, Occurrences(app, asm))
+        Assert.False(app.SilentOperation)
+    End Sub
+
+    <Fact>
+    Public Sub Plates_P_plate_a_bad_size_or_an_existing_drawing_shows_the_error_and_changes_nothing()
+        Dim folder = Cad.Samples()
+        Dim asm = Path.Combine(folder, "ZB-100 机架.iam")
+        ' An unrelated drawing already has the new part's name: it stays as it is.
+        Dim drawing = Path.Combine(folder, "P-2 平板.idw")
+        File.WriteAllText(drawing, "<drawing model=""ZB-001 底板.ipt""><sheet name=""图纸:1"" width=""29.7"" height=""21""/></drawing>")
+        Dim before = File.ReadAllText(drawing)
+        WithCad({asm}, Sub(app)
+            Window.ClickButton("简易钣金件")
+            Press(Open(Of SheetMetalForm)(), "Pplate_PictureBox")
+            Dim p = Open(Of Pplate_Form)()
+            Member(p, "LA_TextBox").Text = "abc"
+            Fails(app, asm, p, "Open_Button", "平板生成失败：", "abc")
+            Member(p, "LA_TextBox").Text = ""
+            Fails(app, asm, p, "Insert_Button", "平板生成失败：", "参数")
+            Member(p, "LA_TextBox").Text = "100"
+            StandIn.Host.FileAnswers.Enqueue(Path.ChangeExtension(drawing, "ipt"))
+            Fails(app, asm, p, "Open_Button", "平板生成失败：", "P-2 平板.idw")
+            StandIn.Host.FileAnswers.Enqueue(Path.ChangeExtension(drawing, "ipt"))
+            Fails(app, asm, p, "Insert_Button", "平板生成失败：", "P-2 平板.idw")
+        End Sub)
+        Assert.Equal(before, File.ReadAllText(drawing))
+    End Sub
+
+    <Fact>
+    Public Sub Plates_U_and_L_plate_a_bad_size_a_failed_save_or_an_existing_drawing_shows_the_error_and_changes_nothing()
+        Dim folder = Cad.Samples()
+        Dim asm = Path.Combine(folder, "ZB-100 机架.iam")
+        ' ZB-001 底板.ipt is open in the assembly, so saving the new part under its name fails.
+        Dim taken = Path.Combine(folder, "ZB-001 底板.ipt")
+        Dim part = File.ReadAllText(taken)
+        Dim drawing = Path.Combine(folder, "P-2 平板.idw")
+        File.WriteAllText(drawing, "<drawing model=""ZB-001 底板.ipt""><sheet name=""图纸:1"" width=""29.7"" height=""21""/></drawing>")
+        Dim before = File.ReadAllText(drawing)
+        WithCad({asm}, Sub(app)
+            Window.ClickButton("简易钣金件")
+            Press(Open(Of SheetMetalForm)(), "Uplate_PictureBox")
+            Dim u = Open(Of Uplate_Form)()
+            Member(u, "T_TextBox").Text = "3x"
+            Fails(app, asm, u, "Open_Button", "U型板生成失败：", "3x")
+            Fails(app, asm, u, "Insert_Button", "U型板生成失败：", "3x")
+            Member(u, "T_TextBox").Text = "3"
+            StandIn.Host.FileAnswers.Enqueue(taken)
+            Fails(app, asm, u, "Open_Button", "U型板生成失败：", "ZB-001 底板.ipt")
+            StandIn.Host.FileAnswers.Enqueue(Path.ChangeExtension(drawing, "ipt"))
+            Fails(app, asm, u, "Insert_Button", "U型板生成失败：", "P-2 平板.idw")
+            u.Close()
+
+            Window.ClickButton("简易钣金件")
+            Press(Open(Of SheetMetalForm)(), "Lplate_PictureBox")
+            Dim l = Open(Of LplateForm)()
+            Member(l, "LB_TextBox").Text = ""
+            Fails(app, asm, l, "Open_Button", "L板生成失败：", "参数")
+            Fails(app, asm, l, "Insert_Button", "L板生成失败：", "参数")
+            Member(l, "LB_TextBox").Text = "40"
+            StandIn.Host.FileAnswers.Enqueue(Path.ChangeExtension(drawing, "ipt"))
+            Fails(app, asm, l, "Open_Button", "L板生成失败：", "P-2 平板.idw")
+            StandIn.Host.FileAnswers.Enqueue(taken)
+            Fails(app, asm, l, "Insert_Button", "L板生成失败：", "ZB-001 底板.ipt")
+        End Sub)
+        Assert.Equal(before, File.ReadAllText(drawing))
+        Assert.Equal(part, File.ReadAllText(taken))
+        Assert.False(File.Exists(Path.ChangeExtension(taken, "idw")))
+    End Sub
 #End Region
 
 #Region "装配体"
