@@ -120,10 +120,11 @@ Public Class BatchTests
                     End Sub)
     End Sub
 
-    ''' <summary>Starts the stand-in on the sample assembly (after a drawing of ZB-001 is added) and shows the file manager at the tab.</summary>
-    Private Shared Sub WithFileManager(tabText As String, body As Action(Of String, DORDERIX.FileManagerForm, Control), Optional absolute As Boolean = False)
+    ''' <summary>Starts the stand-in on the sample assembly (after a drawing of ZB-001 is added and prepare has run on the folder) and shows the file manager at the tab.</summary>
+    Private Shared Sub WithFileManager(tabText As String, body As Action(Of String, DORDERIX.FileManagerForm, Control), Optional absolute As Boolean = False, Optional prepare As Action(Of String) = Nothing)
         Dim folder = Cad.Samples()
         Drawing(folder, "ZB-001 底板.idw", "ZB-001 底板.ipt")
+        If prepare IsNot Nothing Then prepare(folder)
         For Each name In If(absolute, {"ZB-100 机架.iam", "ZB-100 机架.idw"}, {})
             ' References by full path, as a copy made outside the program keeps them.
             Dim file = Path.Combine(folder, name)
@@ -220,6 +221,26 @@ Public Class BatchTests
                 Assert.Equal(Path.Combine(pack, "ZB-100 机架_2.iam"), CType(Member(form, "_packGrid"), DataGridView).Rows(3).Cells("Target").Value)
                 Assert.Contains("file=""ZB-001 底板_2.ipt""", System.IO.File.ReadAllText(Path.Combine(pack, "ZB-100 机架_2.iam")))
             End Sub, absolute:=True)
+    End Sub
+
+    <Fact>
+    Public Sub File_manager_packs_same_named_models_from_two_folders_each_with_its_drawing()
+        WithFileManager("完整打包",
+            Sub(folder, form, tab)
+                Dim pack = Path.Combine(folder, "ZB-100 机架_Pack")
+                Assert.Equal({"打包完成。" & vbCrLf & pack}, Ui.Answering(Sub() Click(tab, "开始打包")))
+                Assert.Contains("model=""ZB-001 底板.ipt""", System.IO.File.ReadAllText(Path.Combine(pack, "ZB-001 底板.idw")))
+                Assert.Contains("model=""ZB-001 底板_2.ipt""", System.IO.File.ReadAllText(Path.Combine(pack, "ZB-001 底板_2.idw")))
+            End Sub, absolute:=True,
+            prepare:=Sub(folder)
+                         ' A second ZB-001 with its own drawing, in a subfolder, placed in the assembly too.
+                         Dim other = Path.Combine(folder, "旧")
+                         System.IO.Directory.CreateDirectory(other)
+                         System.IO.File.Copy(Path.Combine(folder, "ZB-001 底板.ipt"), Path.Combine(other, "ZB-001 底板.ipt"))
+                         Drawing(other, "ZB-001 底板.idw", Path.Combine(other, "ZB-001 底板.ipt"))
+                         Dim iam = Path.Combine(folder, "ZB-100 机架.iam")
+                         System.IO.File.WriteAllText(iam, System.IO.File.ReadAllText(iam).Replace("</assembly>", "<occurrence file=""旧/ZB-001 底板.ipt""/></assembly>"))
+                     End Sub)
     End Sub
 
     <Fact>

@@ -683,9 +683,9 @@ Public Class FileManagerForm
             row.Cells("Target").Value = target
 
             If _packIncludeDrawings.Checked AndAlso item.HasDrawing Then
-                ' Drawing targets keep the source file name as is. GetUniqueTargetPath is applied
-                ' only to models.
-                drawingMap(item.DrawingPath) = Path.Combine(targetRoot, Path.GetFileName(item.DrawingPath))
+                ' The drawing takes its model's packed name, _2 suffix included, so same-named
+                ' models from different folders keep a drawing each.
+                drawingMap(item.DrawingPath) = Path.ChangeExtension(target, Path.GetExtension(item.DrawingPath))
             End If
         Next
         If modelMap.Count = 0 Then Return
