@@ -163,6 +163,26 @@ Public Class BatchTests
     End Sub
 
     <Fact>
+    Public Sub File_manager_renames_a_subassembly_with_a_part_inside_it()
+        WithFileManager("批量重命名",
+            Sub(folder, form, tab)
+                Dim grid = CType(Member(form, "_renameGrid"), DataGridView)
+                Assert.Equal({"ZB-001 底板", "ZB-002 立柱", "ZB-010 支架"}, Column(grid, "OldName"))
+                grid.Rows(0).Cells("Select").Value = False
+                grid.Rows(1).Cells("NewName").Value = "ZB-012 立柱"
+                grid.Rows(2).Cells("NewName").Value = "ZB-011 支架"
+                Click(tab, "执行无损重命名")
+                Assert.Equal({"", "完成", "完成"}, Column(grid, "Status"))
+                Assert.Contains("file=""ZB-011 支架.iam""", System.IO.File.ReadAllText(Path.Combine(folder, "ZB-100 机架.iam")))
+                ' The copy of the subassembly holds the copy of the part, not the old one.
+                Click(tab, "扫描装配体")
+                Assert.Equal({"ZB-001 底板", "ZB-011 支架", "ZB-012 立柱"}, Column(grid, "OldName"))
+            End Sub,
+            prepare:=Sub(folder) System.IO.File.WriteAllText(Path.Combine(folder, "ZB-100 机架.iam"),
+                "<assembly><occurrence file=""ZB-001 底板.ipt""/><occurrence file=""ZB-010 支架.iam""/></assembly>"))
+    End Sub
+
+    <Fact>
     Public Sub File_manager_copies_and_replaces_then_replaces_in_batch()
         WithFileManager("复制/批量替换",
             Sub(folder, form, tab)

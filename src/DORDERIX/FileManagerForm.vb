@@ -480,7 +480,10 @@ Public Class FileManagerForm
                     ' Passing True asks Inventor to swap every occurrence of that file in the same
                     ' assembly in one call.
                     ReplaceOneOccurrence(occ, map(resolvedPath), True)
-                ElseIf occ.Definition.Document.DocumentType = Inventor.DocumentTypeEnum.kAssemblyDocumentObject Then
+                End If
+                ' A subassembly is descended into, a replaced one too, so its copy takes the
+                ' replaced parts inside it.
+                If occ.Definition.Document.DocumentType = Inventor.DocumentTypeEnum.kAssemblyDocumentObject Then
                     Dim sub1 = TryCast(occ.Definition.Document, Inventor.AssemblyDocument)
                     If sub1 IsNot Nothing Then ReplaceOccurrences(sub1.ComponentDefinition.Occurrences, map)
                 End If
