@@ -470,12 +470,15 @@ Public Class FileManagerForm
 
     Private Sub ReplaceOccurrences(occurrences As Inventor.ComponentOccurrences, map As Dictionary(Of String, String))
         For Each occ As Inventor.ComponentOccurrence In occurrences
+            ' Set once the occurrence's file is read; a failure after that is a swap not made.
+            Dim isRead As Boolean = False
             Try
                 ' Suppressed occurrences are neither replaced nor descended into.
                 If occ.Suppressed Then Continue For
                 ' Matching uses the resolved full path and ignores case, because the map is built
                 ' with OrdinalIgnoreCase.
                 Dim resolvedPath = occ.Definition.Document.FullFileName
+                isRead = True
                 If map.ContainsKey(resolvedPath) Then
                     ' Passing True asks Inventor to swap every occurrence of that file in the same
                     ' assembly in one call.
@@ -487,9 +490,10 @@ Public Class FileManagerForm
                     Dim sub1 = TryCast(occ.Definition.Document, Inventor.AssemblyDocument)
                     If sub1 IsNot Nothing Then ReplaceOccurrences(sub1.ComponentDefinition.Occurrences, map)
                 End If
-            Catch ex As Exception
-                ' A failing occurrence is logged and skipped, and the rest of the batch still
-                ' runs.
+            Catch ex As Exception When Not isRead
+                ' An occurrence whose file cannot be read is logged and skipped, and the rest of the
+                ' batch still runs. A failing swap goes on to the caller, which rolls back and
+                ' reports it instead of saving and marking the rows done.
                 Log("替换引用跳过: " & ex.Message)
             End Try
         Next
@@ -498,7 +502,7 @@ Public Class FileManagerForm
     Private Sub ReplaceOneOccurrence(occ As Inventor.ComponentOccurrence, replacementPath As String, replaceAll As Boolean)
         Try
             ' If Replace2 throws, Replace is tried with the same replaceAll flag. An error from
-            ' that call propagates to ReplaceOccurrences.
+            ' that call propagates through ReplaceOccurrences to its caller.
             occ.Replace2(replacementPath, replaceAll, System.Reflection.Missing.Value, True)
         Catch
             occ.Replace(replacementPath, replaceAll)
