@@ -337,9 +337,10 @@ Public Class FileManagerForm
                 desc = GetPropertyValue(doc, "Inventor User Defined Properties", "名称")
             End If
 
-            ' The part number falls back to opening the file from disk when the document is not
-            ' open or the property is blank.
-            If String.IsNullOrWhiteSpace(part) Then
+            ' The part number falls back to opening the file from disk only when the document is
+            ' not open: Open would hand back the open document, read the same blank value and close
+            ' it under the assembly that uses it.
+            If doc Is Nothing Then
                 part = GetPropertyValueByOpening(item.ModelPath, "Design Tracking Properties", "Part Number")
             End If
             ' A blank description sends both fields to the file-name parse, but a part number
