@@ -433,11 +433,12 @@ Public Class FileManagerForm
                 Return False
             End If
             ' Stops at the first clash and refuses the whole batch: a target named twice, a target
-            ' model that already exists, or, when the source has a drawing, an existing .idw
-            ' beside the target. Callers validate before copying, so a False result means no file
-            ' has been written.
-            Dim targetDrawing = Path.ChangeExtension(pair.Value, ".idw")
-            If FindSiblingDrawing(pair.Key) <> "" AndAlso File.Exists(targetDrawing) Then
+            ' model that already exists, or, when the source has a drawing, an existing drawing of
+            ' its type (.idw or .dwg) beside the target. Callers validate before copying, so a False
+            ' result means no file has been written.
+            Dim sourceDrawing = FindSiblingDrawing(pair.Key)
+            Dim targetDrawing = Path.ChangeExtension(pair.Value, Path.GetExtension(sourceDrawing))
+            If sourceDrawing <> "" AndAlso File.Exists(targetDrawing) Then
                 MessageBox.Show(Me, "目标工程图已存在：" & targetDrawing, "文件管理", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return False
             End If
