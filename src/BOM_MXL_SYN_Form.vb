@@ -1,6 +1,8 @@
 Imports System.Net.Http
 
 Public Class BOM_MXL_SYN_Form
+    ' The parts list rows the grid was loaded from; the send writes the grid's cells back into them.
+    Private loaded_mxl As List(Of ZiMingxi)
     Sub New()
 
         ' 此调用是设计器所必需的。
@@ -57,6 +59,7 @@ Public Class BOM_MXL_SYN_Form
         Dim res As Mingxi = Get_mx(oDrawDoc)
 
         Dim ZimxList As List(Of ZiMingxi) = res.mxl
+        loaded_mxl = ZimxList
         Dim rows_left As Integer               '要添加的行数
         ' After Rows.Clear the grid holds 0 rows, so 12 parts list entries add 12 rows.
         rows_left = ZimxList.Count - rowscount_datagrid
@@ -95,6 +98,22 @@ Public Class BOM_MXL_SYN_Form
 
         Dim odoc = g_inventorApplication.ActiveDocument
         Dim mx As Mingxi = Get_mx(odoc)
+        ' Once the list is loaded, the rows sent are the grid's, with the user's edits; each keeps
+        ' its file and expandable flag from the load. A cleared cell (DBNull) goes as "".
+        If loaded_mxl IsNot Nothing Then
+            For row_index = 0 To loaded_mxl.Count - 1
+                Dim row As ZiMingxi = loaded_mxl.Item(row_index)
+                row.xuhao = Convert.ToString(MxbDataGridView.Item("xuhao", row_index).Value)
+                row.liaohao = Convert.ToString(MxbDataGridView.Item("liaohao", row_index).Value)
+                row.daihao = Convert.ToString(MxbDataGridView.Item("daihao", row_index).Value)
+                row.mingcheng = Convert.ToString(MxbDataGridView.Item("mingcheng", row_index).Value)
+                row.shuliang = Convert.ToString(MxbDataGridView.Item("shuliang", row_index).Value)
+                row.cailiao = Convert.ToString(MxbDataGridView.Item("cailiao", row_index).Value)
+                row.weight = Convert.ToString(MxbDataGridView.Item("zhongliang", row_index).Value)
+                row.beizhu = Convert.ToString(MxbDataGridView.Item("beizhu", row_index).Value)
+            Next
+            mx.mxl = loaded_mxl
+        End If
         ' The checkbox alone sets the expand flag sent to the server.
         If zhankai_CheckBox.Checked = True Then
             mx.zhankai = "是"

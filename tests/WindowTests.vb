@@ -198,8 +198,14 @@ Public Class WindowTests
                             Dim grid = CType(Member(f, "MxbDataGridView"), DataGridView)
                             Dim rows = grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow)
                             Assert.Equal({"1 ZB-001 底板 1", "2 ZB-010 支架 2"}, rows.Select(Function(r) $"{r.Cells("xuhao").Value} {r.Cells("daihao").Value} {r.Cells("mingcheng").Value} {r.Cells("shuliang").Value}"))
+                            ' What is sent is the table as edited; the rows keep their files.
+                            grid("mingcheng", 0).Value = "底板甲"
+                            grid("shuliang", 1).Value = "3"
                             Assert.Equal({"成功发送到服务器"}, Ui.Answering(Sub() Click(f, "Send_singleMX_Button")))
                             Dim model = Path.Combine(folder, "ZB-100 机架.iam")
+                            Dim sent = JObject.Parse(DORDERIXModule.GetData(Services.Url & "/inv/", model))("mxl")
+                            Assert.Equal({"1 底板甲 1 False", "2 支架 3 True"}, sent.Select(Function(r) $"{r("xuhao")} {r("mingcheng")} {r("shuliang")} {r("expandable")}"))
+                            Assert.Equal(Path.Combine(folder, "ZB-010 支架.iam"), sent(1)("path").ToString())
                             Assert.Equal({"服务器中已存在此明细", "否"}, {state.Text, DORDERIXModule.Check_zhumx_state(model, "ZB-100").zhankai})
                             CType(Member(f, "zhankai_CheckBox"), CheckBox).Checked = True
                             Assert.Equal(1, Ui.Answering(Sub() Click(f, "Send_singleMX_Button"), DialogResult.No).Count)
