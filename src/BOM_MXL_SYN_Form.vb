@@ -17,8 +17,13 @@ Public Class BOM_MXL_SYN_Form
         Dim ZhuasyS As Inventor.Document
 
         oDoc = g_inventorApplication.ActiveDocument
+        If oDoc.ReferencedDocuments.Count = 0 Then
+            MsgBox("工程图中没有模型。")
+            Me.Close()
+            Exit Sub
+        End If
         ' ReferencedDocuments is 1-based, so this takes the first document the drawing references
-        ' as the main assembly. A drawing with no references fails here.
+        ' as the main assembly.
         ZhuasyS = oDoc.ReferencedDocuments(1)
 
         Dim docinfo As New clsDocInfo

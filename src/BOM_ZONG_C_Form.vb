@@ -8,6 +8,11 @@ Public Class BOM_ZONG_C_Form
     Private ActiveDoc_filepath As String = ""
     Private Sub BOM_ZONG_C_Form_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim odoc = g_inventorApplication.ActiveDocument
+        If odoc.ReferencedDocuments.Count = 0 Then
+            MsgBox("工程图中没有模型。")
+            Me.Close()
+            Exit Sub
+        End If
         ' Inventor collections are 1-based, so this is the first referenced document.
         Dim selected_odoc = odoc.ReferencedDocuments.Item(1)
         Dim doc_inf = New clsDocInfo

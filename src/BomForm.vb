@@ -10,6 +10,11 @@ Public Class BomForm
 
     Private Sub BomForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim odoc As Document = g_inventorApplication.ActiveDocument
+        If odoc.ReferencedDocuments.Count = 0 Then
+            MsgBox("工程图中没有模型。")
+            Me.Close()
+            Exit Sub
+        End If
 
         ' The first referenced document is taken as the assembly. Load does not check its type;
         ' Load_iam_Button_Click does.

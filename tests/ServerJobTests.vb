@@ -142,6 +142,23 @@ Public Class ServerJobTests
     End Sub
 
     <Fact>
+    Public Sub Data_extraction_and_total_list_say_a_drawing_has_no_model()
+        Dim folder = Cad.Samples(), drawing = Path.Combine(folder, "空白.idw")
+        IO.File.WriteAllText(drawing, "<drawing><sheet name=""图纸:1"" width=""42"" height=""29.7""/></drawing>")
+        Cad.WithCad({drawing}, Sub(app)
+            For Each button In {"Ti_ZMX_Button", "check_zcmx_Button"}
+                Assert.Equal({"工程图中没有模型。"}, Ui.Answering(Sub() Click(Find(Cad.Panel, button))))
+            Next
+            Assert.True(Application.OpenForms.OfType(Of BomForm)().Single().IsDisposed)
+            Assert.True(Application.OpenForms.OfType(Of BOM_ZONG_C_Form)().Single().IsDisposed)
+            ' Mono keeps a form closed in its Load in OpenForms; the other tests look for the one open window.
+            For Each closed In Application.OpenForms.Cast(Of Form).Where(Function(f) f.IsDisposed).ToList()
+                GetType(FormCollection).GetMethod("Remove", Hidden).Invoke(Application.OpenForms, {closed})
+            Next
+        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Total_list_loads_switches_rows_and_exports_to_Excel()
         Dim folder = Cad.Samples(), drawing = SubDrawing(folder)
         Cad.WithCad({drawing, Path.Combine(folder, "ZB-100 机架.idw")}, Sub(app)

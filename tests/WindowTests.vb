@@ -213,6 +213,12 @@ Public Class WindowTests
                             Assert.Equal(2, Ui.Answering(Sub() Click(f, "Send_singleMX_Button"), DialogResult.Yes, DialogResult.OK).Count)
                             Assert.Equal("是", DORDERIXModule.Check_zhumx_state(model, "ZB-100").zhankai)
                             f.Close()
+                            ' A drawing without a model: a message, and no window.
+                            IO.File.WriteAllText(Path.Combine(folder, "空白.idw"), "<drawing><sheet name=""图纸:1"" width=""42"" height=""29.7""/></drawing>")
+                            app.Documents.Open(Path.Combine(folder, "空白.idw"), True)
+                            f = New BOM_MXL_SYN_Form()
+                            Assert.Equal({"工程图中没有模型。"}, Ui.Answering(Sub() f.Show()))
+                            Assert.True(f.IsDisposed)
                         End Sub)
     End Sub
 
