@@ -115,9 +115,11 @@ Public Class BOM_ZONG_C_Form
                         MxbDataGridView.ClearSelection()
                         MxbDataGridView.Rows(e.RowIndex).Selected = True
                     End If
-                    If MxbDataGridView.SelectedRows.Count = 1 Then
-                        MxbDataGridView.CurrentCell = MxbDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex)
-                    End If
+                    ' The clicked cell becomes current, since the menu handlers read CurrentRow;
+                    ' moving it clears the selection, so the kept rows are selected again.
+                    Dim kept_rows = MxbDataGridView.SelectedRows.Cast(Of DataGridViewRow).ToList()
+                    MxbDataGridView.CurrentCell = MxbDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex)
+                    kept_rows.ForEach(Sub(r) r.Selected = True)
 
                 End If
             End If

@@ -591,11 +591,11 @@ Public Class BomForm
                     MxbDataGridView.Rows(e.RowIndex).Selected = True
                 End If
 
-                ' The current cell only moves when one row is selected, so a multi-row selection
-                ' made earlier is kept.
-                If MxbDataGridView.SelectedRows.Count = 1 Then
-                    MxbDataGridView.CurrentCell = MxbDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex)
-                End If
+                ' The clicked cell becomes current, since the menu reads CurrentRow; moving it clears
+                ' the selection, so a multi-row selection made earlier is selected again.
+                Dim kept_rows = MxbDataGridView.SelectedRows.Cast(Of DataGridViewRow).ToList()
+                MxbDataGridView.CurrentCell = MxbDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex)
+                kept_rows.ForEach(Sub(r) r.Selected = True)
             End If
         End If
 

@@ -184,9 +184,14 @@ Public Class ServerJobTests
                 Assert.Equal({"", "", "2"}, Rows(grid, "fuxiang"))
                 Assert.Equal("总行数： 3", CType(Find(form, "count_Label"), Label).Text)
                 Assert.Equal({False, True, False}, grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.DefaultCellStyle.BackColor = Color.Red AndAlso r.ContextMenuStrip IsNot Nothing))
+                ' A right click on a row of a two-row selection: the menu acts on the clicked row, and the selection stays.
+                grid.CurrentCell = grid(1, 0)
+                grid.Rows(0).Selected = True
+                grid.Rows(1).Selected = True
                 RightClick(grid, 1, 1)
                 Assert.Equal("取消展开", toggle.Text)
-                toggle.PerformClick()
+                Assert.Equal(2, grid.SelectedRows.Count)
+                Assert.Empty(Ui.Answering(Sub() toggle.PerformClick()))
                 Assert.Equal({"1", "2"}, Rows(grid, "xuhao"))
                 Assert.Equal("否", Stored(Path.Combine(folder, "ZB-010 支架.iam")).zhankai)
                 RightClick(grid, 1, 1)
