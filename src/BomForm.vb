@@ -303,13 +303,14 @@ Public Class BomForm
     End Sub
 
     ''' <summary>
-    ''' Collapses every expandable row, from the first to the count taken on entry.
+    ''' Collapses every expandable row, from the last up, so the child rows a collapse removes are
+    ''' all below the rows still to come.
     ''' </summary>
     Private Sub Dis_Expand_partslist(ByVal opartslist As PartsList)
 
         Dim row_c As Integer = opartslist.PartsListRows.Count
 
-        For i = 1 To row_c
+        For i = row_c To 1 Step -1
             Dim orow As PartsListRow = opartslist.PartsListRows.Item(i)
             If orow.Expandable = True Then
                 orow.Expanded = False

@@ -346,6 +346,11 @@ Public Class ServerJobTests
                 DORDERIXModule.Set_zhankai(New ZCMingxi With {.path = subAsm})
                 Assert.Equal(3, expand())
                 Assert.False(app.SilentOperation)
+                ' Collapsing folds the expanded row back, though its child rows go during the pass.
+                GetType(BomForm).GetMethod("Expand_partslist", Hidden).Invoke(form, Nothing)
+                GetType(BomForm).GetMethod("Dis_Expand_partslist", Hidden).Invoke(form, {list})
+                Assert.Equal(2, list.PartsListRows.Count)
+                Assert.False(list.PartsListRows(2).Expanded)
             End Using
         End Sub)
     End Sub
