@@ -159,6 +159,10 @@ Public Class BatchExportForm
 
     Private Sub LoadData()
         If _dgv Is Nothing Then Return
+        ' Level and Export are locked while scanning, since the DoEvents calls below would otherwise
+        ' let them start a second scan or an export over a half-filled grid.
+        _levelOptionsPanel.Enabled = False
+        _exportBtn.Enabled = False
         _dgv.Rows.Clear()
 
         _statusLabel.Text = "Scanning components..."
@@ -175,6 +179,8 @@ Public Class BatchExportForm
         End If
 
         _statusLabel.Text = _dgv.Rows.Count & " components found."
+        _levelOptionsPanel.Enabled = True
+        _exportBtn.Enabled = True
 
         ' Newly added rows start visible, so the current filter is applied again.
         FilterChanged(Nothing, EventArgs.Empty)

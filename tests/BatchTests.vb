@@ -65,6 +65,27 @@ Public Class BatchTests
     End Sub
 
     <Fact>
+    Public Sub Batch_export_waits_for_the_scan_before_exporting()
+        Dim folder = Cad.Samples()
+        Cad.WithCad({Path.Combine(folder, "ZB-100 机架.iam")},
+                    Sub(app)
+                        Using form As New BatchExportForm(Asm(app))
+                            form.Show()
+                            Dim grid = CType(Member(form, "_dgv"), DataGridView)
+                            ' Export clicked while the all-levels scan pumps messages does not run. (Mono's
+                            ' RadioButton.PerformClick checks a disabled button, so the level switch is not clicked here.)
+                            form.BeginInvoke(Sub() CType(Ctl(form, "Export"), Button).PerformClick())
+                            Assert.Empty(Ui.Answering(Sub() Click(form, "All levels")))
+                            Assert.Equal({"ZB-100 机架", "ZB-001 底板", "ZB-010 支架", "ZB-002 立柱"}, Column(grid, "Name"))
+                            Assert.True(Ctl(form, "First level").Enabled AndAlso Ctl(form, "Export").Enabled)
+                            Click(form, "PDF")
+                            Click(form, "Select All")
+                            Assert.Contains("OK: 1", Ui.Answering(Sub() Click(form, "Export"), DialogResult.No).Single())
+                        End Using
+                    End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Batch_export_refusals_dwg_flat_merged_cancel_and_file_location()
         Dim folder = Cad.Samples()
         Drawing(folder, "ZB-001 底板.idw", "ZB-001 底板.ipt")
