@@ -143,7 +143,10 @@ Public Class BOM_ZONG_C_Form
         Dim odoc = g_inventorApplication.ActiveDocument
         Dim selected_odoc = odoc.ReferencedDocuments.Item(1)
         Dim toexc = New ClsOutToExcel
-        toexc.Daochu(MxbDataGridView, selected_odoc)
-        toexc.Dispose()
+        Try
+            toexc.Daochu(MxbDataGridView, selected_odoc)
+        Finally
+            toexc.Dispose()
+        End Try
     End Sub
 End Class

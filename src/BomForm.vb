@@ -484,13 +484,15 @@ Public Class BomForm
                         oDrawDoc = g_inventorApplication.Documents.Open(x_iddw_path, False)
 
                         Try
-                            ' On failure the row is marked as failed and the loop moves to the
-                            ' next row.
+                            ' On failure the row is marked as failed, the drawing is closed and
+                            ' the loop moves to the next row.
                             omingxi = Get_mx(oDrawDoc)
 
                         Catch ex As Exception
                             MsgBox(ex.ToString)
                             MxbDataGridView("state", i).Value = "获取工程图明细失败"
+                            oDrawDoc.Close(False)
+                            g_inventorApplication.SilentOperation = False
                             Continue For
                         End Try
 
