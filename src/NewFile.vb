@@ -215,9 +215,11 @@ End Sub
         If Not File.Exists(templatePath) Then
             MessageBox.Show("模板文件不存在: " & templatePath)
             ' The template is missing, so a fetched but unused part number is handed back before
-            ' leaving.
+            ' leaving, and cleared so that it is neither used nor handed back again.
             If Not String.IsNullOrEmpty(Me.singleModePartNo) AndAlso Not Me.singleModePartNoUsed Then
-                Await CallRecycleApiAsync(Me.singleModePartNo)
+                Dim recycled = Me.singleModePartNo
+                Me.singleModePartNo = "" : TextBoxPartNo.Text = "" : GetPartNo.Enabled = True
+                Await CallRecycleApiAsync(recycled)
             End If
             Return
         End If
@@ -295,11 +297,13 @@ End Sub
                 End If
             Else
                 ' An empty file name without an error also counts as a cancel, so the unused
-                ' number is returned.
+                ' number is returned and cleared, so that closing does not return it again.
                 newDoc.Close(True)
                 g_inventorApplication.SilentOperation = False
                 If Not String.IsNullOrEmpty(Me.singleModePartNo) AndAlso Not Me.singleModePartNoUsed Then
-                    Await CallRecycleApiAsync(Me.singleModePartNo)
+                    Dim recycled = Me.singleModePartNo
+                    Me.singleModePartNo = "" : TextBoxPartNo.Text = "" : GetPartNo.Enabled = True
+                    Await CallRecycleApiAsync(recycled)
                 End If
             End If
 
@@ -309,8 +313,10 @@ End Sub
             g_inventorApplication.SilentOperation = False
             If Not String.IsNullOrEmpty(Me.singleModePartNo) AndAlso Not Me.singleModePartNoUsed Then
                 ' Visual Basic does not allow Await inside a Catch block, so the unused part
-                ' number is returned without waiting for the result.
-                Task.Run(Sub() CallRecycleApiAsync(Me.singleModePartNo))
+                ' number is returned without waiting for the result, and cleared.
+                Dim recycled = Me.singleModePartNo
+                Me.singleModePartNo = "" : TextBoxPartNo.Text = "" : GetPartNo.Enabled = True
+                Task.Run(Sub() CallRecycleApiAsync(recycled))
             End If
         End Try
 

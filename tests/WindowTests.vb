@@ -151,10 +151,18 @@ Public Class WindowTests
                             Click(f, "ButtonCreate")
                             Assert.Empty(Window.DocumentNames)
                             Ui.WaitFor(Function() False, 1)
+                            ' Cancel hands the number back and clears it; the next caller gets it.
                             Assert.Equal(number, latest())
+                            Assert.Equal("", no.Text)
+                            Assert.True(CType(Member(f, "GetPartNo"), Button).Enabled)
+                            ' A number fetched again and not used goes back when the window closes, once.
+                            Click(f, "GetPartNo")
+                            Assert.True(Ui.WaitFor(Function() no.Text.StartsWith("A-")))
+                            Dim second = no.Text
                             f.Close()
                             Ui.WaitFor(Function() False, 1)
-                            Assert.Equal(number, latest())
+                            Assert.Equal(second, latest())
+                            Assert.DoesNotContain(latest(), {number, second})
                             Task.Run(Function() DORDERIXModule.CallRecycleApiAsync(number)).Wait()
 
                             f = NewFileWindow(config)
@@ -182,6 +190,30 @@ Public Class WindowTests
                             Assert.Equal(custom, CType(Member(f, "TextBoxPartTemplate"), TextBox).Text)
                             Assert.Equal(Path.Combine(app.FileOptions.TemplatesPath, "Weldment.iam"), CType(Member(f, "TextBoxWeldmentTemplate"), TextBox).Text)
                             f.Close()
+                            G.UserToken = ""
+                        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NewFile_an_empty_save_name_hands_the_number_back_once_and_clears_it()
+        Dim folder = Cad.Samples()
+        Cad.WithCad({}, Sub(app)
+                            SignIn()
+                            Dim f = NewFileWindow(Path.Combine(folder, "config.ini"))
+                            Dim no = CType(Member(f, "TextBoxPartNo"), TextBox)
+                            Click(f, "GetPartNo")
+                            Assert.True(Ui.WaitFor(Function() no.Text.StartsWith("P-")))
+                            Dim number = no.Text
+                            StandIn.Host.FileAnswers.Enqueue("")
+                            Click(f, "ButtonCreate")
+                            Ui.WaitFor(Function() False, 1)
+                            Assert.Empty(Window.DocumentNames)
+                            Assert.Equal(number, LatestPart())
+                            Assert.Equal("", no.Text)
+                            Assert.True(CType(Member(f, "GetPartNo"), Button).Enabled)
+                            f.Close()
+                            Ui.WaitFor(Function() False, 1)
+                            Assert.NotEqual(number, LatestPart())
                             G.UserToken = ""
                         End Sub)
     End Sub
