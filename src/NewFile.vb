@@ -277,12 +277,13 @@ End Sub
                 ' saved file and not on the hidden one.
                 newDoc.Update()
                 newDoc.SaveAs(saveFileName, False)
+                ' 标记为已转换：文件已用此编号保存，之后重开失败也不归还
+                Me.singleModePartNoUsed = True
                 newDoc.Close(True)
+                ' 已关闭，出错时 Catch 不再关闭它
+                newDoc = Nothing
                 g_inventorApplication.SilentOperation = False
                 g_inventorApplication.Documents.Open(saveFileName, True)
-
-                ' 标记为已转换，新建成功
-                Me.singleModePartNoUsed = True
 
                 ' The server is updated only when online and a part number was entered.
                 If CheckBoxAsFileName.Checked AndAlso asDoc IsNot Nothing AndAlso OnLineMode() AndAlso Not String.IsNullOrEmpty(oDaihao) Then

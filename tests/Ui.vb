@@ -66,6 +66,42 @@ Public Module Ui
         Return True
     End Function
 
+    ''' <summary>
+    ''' Exceptions the add-in leaves unhandled in work posted to the UI thread (an Async Sub's failure) while
+    ''' action runs and after: the program reports them or ends, while Mono's WinForms drops them.
+    ''' </summary>
+    Public Function Unhandled(action As Action) As List(Of Exception)
+        Dim previous = SynchronizationContext.Current, keeping As New Keeping(previous)
+        SynchronizationContext.SetSynchronizationContext(keeping)
+        Try
+            action()
+        Finally
+            SynchronizationContext.SetSynchronizationContext(previous)
+        End Try
+        Return keeping.Errors
+    End Function
+
+    Private Class Keeping
+        Inherits SynchronizationContext
+        Public ReadOnly Errors As New List(Of Exception)
+        Private ReadOnly ui As SynchronizationContext
+        Public Sub New(ui As SynchronizationContext)
+            Me.ui = ui
+        End Sub
+        Public Overrides Sub Post(d As SendOrPostCallback, state As Object)
+            ui.Post(Sub(s)
+                        Try
+                            d(s)
+                        Catch ex As Exception
+                            Errors.Add(ex)
+                        End Try
+                    End Sub, state)
+        End Sub
+        Public Overrides Function CreateCopy() As SynchronizationContext
+            Return Me
+        End Function
+    End Class
+
     ''' <summary>Texts of the message boxes answered while action ran; each is answered with the next of answers (the last repeats).</summary>
     Public Function Answering(action As Action, ParamArray answers As DialogResult()) As List(Of String)
         Dim texts As New List(Of String)

@@ -219,6 +219,41 @@ Public Class WindowTests
     End Sub
 
     <Fact>
+    Public Sub NewFile_keeps_the_saved_file_and_its_number_when_opening_it_again_fails()
+        Dim folder = Cad.Samples()
+        Cad.WithCad({}, Sub(app)
+                            SignIn()
+                            Dim f = NewFileWindow(Path.Combine(folder, "config.ini"))
+                            Dim no = CType(Member(f, "TextBoxPartNo"), TextBox)
+                            Click(f, "GetPartNo")
+                            Assert.True(Ui.WaitFor(Function() no.Text.StartsWith("P-")))
+                            Dim number = no.Text
+                            CType(Member(f, "TextBoxDescription"), TextBox).Text = "底板"
+                            Dim saved = Path.Combine(folder, number & " 底板.ipt")
+                            ' The program cannot open the saved file again.
+                            Dim refuse As StandIn.StandInDocuments.ActivatingEventHandler = Sub(d) Throw New IOException("无法打开：" & saved)
+                            AddHandler app.Docs.Activating, refuse
+                            Dim errors As List(Of Exception)
+                            Try
+                                StandIn.Host.FileAnswers.Enqueue(folder)
+                                errors = Ui.Unhandled(Sub() Click(f, "ButtonCreate"))
+                                Ui.WaitFor(Function() False, 1)
+                            Finally
+                                RemoveHandler app.Docs.Activating, refuse
+                            End Try
+                            Assert.Empty(errors)
+                            Assert.True(File.Exists(saved))
+                            Assert.False(app.SilentOperation)
+                            Assert.Equal(number, no.Text)
+                            Assert.NotEqual(number, LatestPart())
+                            f.Close()
+                            Ui.WaitFor(Function() False, 1)
+                            Assert.NotEqual(number, LatestPart())
+                            G.UserToken = ""
+                        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Parts_list_sync_on_a_drawing_loads_the_list_and_asks_before_overwriting()
         Dim folder = Cad.Samples()
         Cad.WithCad({Path.Combine(folder, "ZB-100 机架.idw")}, Sub(app)

@@ -367,7 +367,11 @@ Namespace StandIn
       Dim x As New XDocument(ToXml(dir))
       x.Save(file)
     End Sub
+    Private closed As Boolean
+    ''' <summary>Closing again a document that Close has closed (and that nothing keeps loaded) fails, as in the program.</summary>
     Public Sub Close(Optional SkipSave As Boolean = False) Implements _Document.Close
+      If closed AndAlso Not Docs.All.Contains(Me) Then Throw New InvalidOperationException("文档已关闭")
+      closed = True
       Docs.Remove(Me)
     End Sub
   End Class
