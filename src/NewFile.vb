@@ -370,15 +370,16 @@ End Sub
 
     ''' <summary>
     ''' Returns an unused part number only when online, because the server cannot be reached
-    ''' offline.
+    ''' offline. The FormClosing handlers run first, while the close can still be cancelled; a
+    ''' cancelled close keeps the number.
     ''' </summary>
     Protected Overrides Async Sub OnFormClosing(e As FormClosingEventArgs)
-        If OnLineMode() Then
+        MyBase.OnFormClosing(e)
+        If OnLineMode() AndAlso Not e.Cancel Then
             If Not String.IsNullOrEmpty(Me.singleModePartNo) AndAlso Not Me.singleModePartNoUsed Then
                 Await CallRecycleApiAsync(Me.singleModePartNo)
             End If
         End If
-        MyBase.OnFormClosing(e)
 
     End Sub
 
