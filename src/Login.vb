@@ -222,8 +222,8 @@ Public Class LOGIN
             ' Token过期，尝试刷新
             Dim refreshed = Await DORDERIXModule.RefreshAccessTokenAsync()
             If refreshed Then
-                ' 重新请求
-                client.DefaultRequestHeaders.Authorization = New Headers.AuthenticationHeaderValue("Bearer", token)
+                ' 用刷新后的token重新请求
+                client.DefaultRequestHeaders.Authorization = New Headers.AuthenticationHeaderValue("Bearer", Globals.UserToken)
                 response = Await client.GetAsync(PortalUrl & "/api/userinfo/")
             End If
         End If
