@@ -104,17 +104,19 @@ Public Module Globals
 
     ''' <summary>
     ''' FileMode.Create overwrites any existing file. This never returns False; failures arrive
-    ''' as exceptions.
+    ''' as exceptions, and the file is closed on them too.
     ''' </summary>
     Public Function WriteEmbeddedResourceToFile(ByVal byteTemp As Byte(), Filepath As String) As Boolean
-        Dim fs As New FileStream(Filepath, FileMode.Create)
-        Dim bw As New BinaryWriter(fs)
-        bw.Write(byteTemp)
-        bw.Flush()
-        bw.Close()
-        bw.Dispose()
-        fs.Close()
-        fs.Dispose()
+        Using fs As New FileStream(Filepath, FileMode.Create)
+            Using bw As New BinaryWriter(fs)
+                bw.Write(byteTemp)
+                bw.Flush()
+                bw.Close()
+                bw.Dispose()
+                fs.Close()
+                fs.Dispose()
+            End Using
+        End Using
         Return True
     End Function
 
