@@ -58,6 +58,9 @@ Namespace DORDERIX
 			' This function is called by Inventor when the AddIn is unloaded. The AddIn will be
 			' unloaded either manually by the user or automatically when Inventor shuts down.
 			
+			' A disable answer (DiableSelnotra) has released the events and deleted the tabs already.
+			Dim tabsDeleted As Boolean = m_uiEvents Is Nothing
+			
 			' Release objects.
 			m_appEvents = Nothing
 			m_uiEvents = Nothing
@@ -67,10 +70,12 @@ Namespace DORDERIX
 			g_inventorApplication = Nothing
 			
 			'Delete our GUI changes
-			FLMcustomTab.Delete
-			FLMcustomTab_asm.Delete
-			FLMcustomTab_drw.Delete
-			FLMcustomTab_zero.Delete
+			If Not tabsDeleted Then
+				FLMcustomTab.Delete
+				FLMcustomTab_asm.Delete
+				FLMcustomTab_drw.Delete
+				FLMcustomTab_zero.Delete
+			End If
 			
 			' Forces the runtime wrappers of released Inventor objects to be finalized now rather
 			' than after the add-in unloads.
