@@ -217,9 +217,7 @@ End Sub
             ' The template is missing, so a fetched but unused part number is handed back before
             ' leaving, and cleared so that it is neither used nor handed back again.
             If Not String.IsNullOrEmpty(Me.singleModePartNo) AndAlso Not Me.singleModePartNoUsed Then
-                Dim recycled = Me.singleModePartNo
-                Me.singleModePartNo = "" : TextBoxPartNo.Text = "" : GetPartNo.Enabled = True
-                Await CallRecycleApiAsync(recycled)
+                Await CallRecycleApiAsync(TakeBackPartNo())
             End If
             Return
         End If
@@ -302,9 +300,7 @@ End Sub
                 newDoc.Close(True)
                 g_inventorApplication.SilentOperation = False
                 If Not String.IsNullOrEmpty(Me.singleModePartNo) AndAlso Not Me.singleModePartNoUsed Then
-                    Dim recycled = Me.singleModePartNo
-                    Me.singleModePartNo = "" : TextBoxPartNo.Text = "" : GetPartNo.Enabled = True
-                    Await CallRecycleApiAsync(recycled)
+                    Await CallRecycleApiAsync(TakeBackPartNo())
                 End If
             End If
 
@@ -315,13 +311,22 @@ End Sub
             If Not String.IsNullOrEmpty(Me.singleModePartNo) AndAlso Not Me.singleModePartNoUsed Then
                 ' Visual Basic does not allow Await inside a Catch block, so the unused part
                 ' number is returned without waiting for the result, and cleared.
-                Dim recycled = Me.singleModePartNo
-                Me.singleModePartNo = "" : TextBoxPartNo.Text = "" : GetPartNo.Enabled = True
+                Dim recycled = TakeBackPartNo()
                 Task.Run(Sub() CallRecycleApiAsync(recycled))
             End If
         End Try
 
     End Sub
+
+    ''' <summary>
+    ''' The unused number, taken out of the window (box emptied, 获取 enabled again) so that it is
+    ''' handed back once and not used.
+    ''' </summary>
+    Private Function TakeBackPartNo() As String
+        Dim recycled = Me.singleModePartNo
+        Me.singleModePartNo = "" : TextBoxPartNo.Text = "" : GetPartNo.Enabled = True
+        Return recycled
+    End Function
 
     Private Async Sub GetPartNo_Click(sender As Object, e As EventArgs) Handles GetPartNo.Click
 
