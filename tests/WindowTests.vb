@@ -101,6 +101,16 @@ Public Class WindowTests
         Return f
     End Function
 
+    ''' <summary>Signs in and opens the new-file window with a part number fetched into its box.</summary>
+    Private Shared Function NewFileWithNumber(folder As String) As NewFile
+        SignIn()
+        Dim f = NewFileWindow(Path.Combine(folder, "config.ini"))
+        Dim no = CType(Member(f, "TextBoxPartNo"), TextBox)
+        Click(f, "GetPartNo")
+        Assert.True(Ui.WaitFor(Function() no.Text.StartsWith("P-")))
+        Return f
+    End Function
+
     Private Shared Sub Click(f As Form, name As String)
         CType(Member(f, name), Button).PerformClick()
     End Sub
@@ -198,11 +208,8 @@ Public Class WindowTests
     Public Sub NewFile_an_empty_save_name_hands_the_number_back_once_and_clears_it()
         Dim folder = Cad.Samples()
         Cad.WithCad({}, Sub(app)
-                            SignIn()
-                            Dim f = NewFileWindow(Path.Combine(folder, "config.ini"))
+                            Dim f = NewFileWithNumber(folder)
                             Dim no = CType(Member(f, "TextBoxPartNo"), TextBox)
-                            Click(f, "GetPartNo")
-                            Assert.True(Ui.WaitFor(Function() no.Text.StartsWith("P-")))
                             Dim number = no.Text
                             StandIn.Host.FileAnswers.Enqueue("")
                             Click(f, "ButtonCreate")
@@ -222,11 +229,8 @@ Public Class WindowTests
     Public Sub NewFile_keeps_the_saved_file_and_its_number_when_opening_it_again_fails()
         Dim folder = Cad.Samples()
         Cad.WithCad({}, Sub(app)
-                            SignIn()
-                            Dim f = NewFileWindow(Path.Combine(folder, "config.ini"))
+                            Dim f = NewFileWithNumber(folder)
                             Dim no = CType(Member(f, "TextBoxPartNo"), TextBox)
-                            Click(f, "GetPartNo")
-                            Assert.True(Ui.WaitFor(Function() no.Text.StartsWith("P-")))
                             Dim number = no.Text
                             CType(Member(f, "TextBoxDescription"), TextBox).Text = "底板"
                             Dim saved = Path.Combine(folder, number & " 底板.ipt")
