@@ -1,4 +1,0 @@
-Partial Public Class DORDERIXForm
-    Inherits System.Windows.Forms.Form
-
-End Class
