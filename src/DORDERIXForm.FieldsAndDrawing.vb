@@ -642,7 +642,7 @@ Partial Public Class DORDERIXForm
 
     Private Sub PrintA4_Button_Click(sender As Object, e As EventArgs) Handles PrintA4_Button.Click
 
-        Dim Print_mkr As New t
+        Dim printer As New A4Printer
         If g_inventorApplication.Documents.Count = 0 Then
             MsgBox("请打开零件文档")
             Exit Sub
@@ -656,14 +656,14 @@ Partial Public Class DORDERIXForm
         End If
         ' The printer name is taken from the combo box. Afterwards the box is refreshed from the
         ' drawing's PrintManager, so it shows the printer that manager reports after the call.
-        Print_mkr.db = Printer_ComboBox.Text
-        Print_mkr.dd()
+        printer.PrinterName = Printer_ComboBox.Text
+        printer.PrintA4()
         Dim PrintDoc As Inventor.Document
         PrintDoc = g_inventorApplication.ActiveDocument
         Dim oPrintManager As Inventor.PrintManager
         oPrintManager = PrintDoc.PrintManager
         Printer_ComboBox.Text = oPrintManager.Printer
-        Print_mkr.db = Nothing
+        printer.PrinterName = Nothing
     End Sub
 
     Private Sub PrintA3_Button_Click(sender As Object, e As EventArgs) Handles PrintA3_Button.Click

@@ -545,11 +545,11 @@ Public Module DORDERIXModule
 End Module
 
 ''' <summary>
-''' 打印A4：db为打印机名称
+''' 打印A4：PrinterName为打印机名称
 ''' </summary>
-Public Class t
-    Public db As String
-    Public Sub dd()
-        A4(db)
+Public Class A4Printer
+    Public PrinterName As String
+    Public Sub PrintA4()
+        A4(PrinterName)
     End Sub
 End Class
