@@ -50,7 +50,7 @@ Partial Class DORDERIXForm
         Me.PrintA3_Button = New System.Windows.Forms.Button()
         Me.PartsList_Out_Button = New System.Windows.Forms.Button()
         Me.PartslistAl_Button = New System.Windows.Forms.Button()
-        Me.Partslits_Button = New System.Windows.Forms.Button()
+        Me.Partslist_Button = New System.Windows.Forms.Button()
         Me.Printer_ComboBox = New System.Windows.Forms.ComboBox()
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
         Me.AdjustPartslist_GroupBox = New System.Windows.Forms.GroupBox()
@@ -648,17 +648,17 @@ Partial Class DORDERIXForm
         Me.ToolTip1.SetToolTip(Me.PartslistAl_Button, "如果明细栏发生位移，可用此功能自动复位")
         Me.PartslistAl_Button.UseVisualStyleBackColor = True
         '
-        'Partslits_Button
+        'Partslist_Button
         '
-        Me.Partslits_Button.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.Partslits_Button.Location = New System.Drawing.Point(45, 25)
-        Me.Partslits_Button.Margin = New System.Windows.Forms.Padding(4, 4, 4, 4)
-        Me.Partslits_Button.Name = "Partslits_Button"
-        Me.Partslits_Button.Size = New System.Drawing.Size(87, 31)
-        Me.Partslits_Button.TabIndex = 3
-        Me.Partslits_Button.Text = "生成明细"
-        Me.ToolTip1.SetToolTip(Me.Partslits_Button, "自动在标题栏上生成明细栏")
-        Me.Partslits_Button.UseVisualStyleBackColor = True
+        Me.Partslist_Button.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.Partslist_Button.Location = New System.Drawing.Point(45, 25)
+        Me.Partslist_Button.Margin = New System.Windows.Forms.Padding(4, 4, 4, 4)
+        Me.Partslist_Button.Name = "Partslist_Button"
+        Me.Partslist_Button.Size = New System.Drawing.Size(87, 31)
+        Me.Partslist_Button.TabIndex = 3
+        Me.Partslist_Button.Text = "生成明细"
+        Me.ToolTip1.SetToolTip(Me.Partslist_Button, "自动在标题栏上生成明细栏")
+        Me.Partslist_Button.UseVisualStyleBackColor = True
         '
         'Printer_ComboBox
         '
@@ -728,7 +728,7 @@ Partial Class DORDERIXForm
         Me.GroupBox1.Controls.Add(Me.syn_mx_Button)
         Me.GroupBox1.Controls.Add(Me.PartslistAl_Button)
         Me.GroupBox1.Controls.Add(Me.PartsList_Out_Button)
-        Me.GroupBox1.Controls.Add(Me.Partslits_Button)
+        Me.GroupBox1.Controls.Add(Me.Partslist_Button)
         Me.GroupBox1.Location = New System.Drawing.Point(5, 199)
         Me.GroupBox1.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
         Me.GroupBox1.Name = "GroupBox1"
@@ -1400,7 +1400,7 @@ Partial Class DORDERIXForm
     Friend WithEvents SurfaceTexture_Button As System.Windows.Forms.Button
     Friend WithEvents PartsList_Out_Button As System.Windows.Forms.Button
     Friend WithEvents PartslistAl_Button As System.Windows.Forms.Button
-    Friend WithEvents Partslits_Button As System.Windows.Forms.Button
+    Friend WithEvents Partslist_Button As System.Windows.Forms.Button
     Friend WithEvents PrintA3_Button As System.Windows.Forms.Button
     Friend WithEvents Printer_ComboBox As System.Windows.Forms.ComboBox
     Friend WithEvents PrintA4_Button As System.Windows.Forms.Button

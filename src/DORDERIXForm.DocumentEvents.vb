@@ -137,9 +137,7 @@ Partial Public Class DORDERIXForm
         Dim odoc As Document
         odoc = g_inventorApplication.ActiveDocument
 
-        Dim model_path As String = odoc.FullFileName
-
-        OpenFolderAndSelectSpecialFile(model_path)
+        OpenFolderAndSelectSpecialFile(odoc.FullFileName)
     End Sub
 
     Private Sub OuserInputEvents_OnUnSelect(UnSelectedEntities As ObjectsEnumerator, SelectionDevice As SelectionDeviceEnum, ModelPosition As Point, ViewPosition As Point2d, View As View) Handles OuserInputEvents.OnUnSelect
@@ -245,9 +243,8 @@ Partial Public Class DORDERIXForm
     ''' behind a selected balloon. Any other selection writes nothing, and each write asks for
     ''' confirmation first.
     ''' </summary>
-    Public Sub WriteDateToDocument(odoc As Document, Optional InfoType As String = "all")
+    Public Sub WriteDataToDocument(odoc As Document, Optional InfoType As String = "all")
         Dim sel As SelectSet = odoc.SelectSet
-        Dim int_count As Integer = sel.Count
         Select Case odoc.DocumentType
             Case DocumentTypeEnum.kAssemblyDocumentObject
 
@@ -434,7 +431,7 @@ Line_Exit:
         OnlyWriteLiaoHaoButton.Visible = False
         Dim odoc As Document
         odoc = g_inventorApplication.ActiveDocument
-        WriteDateToDocument(odoc, "all")
+        WriteDataToDocument(odoc, "all")
     End Sub
 
     ''' <summary>

@@ -10,8 +10,8 @@ Partial Public Class DORDERIXForm
     ''' referenced model, and one selected balloon gives the components of its parts-list rows. Any
     ''' other selection count or document type leaves the form unchanged.
     ''' </summary>
-    Public Sub GetdateFromDocument(odoc As Inventor.Document, Optional InfoType As String = "all")
-        Dim oDrawDoc As Inventor.Document
+    Public Sub GetDataFromDocument(odoc As Inventor.Document, Optional InfoType As String = "all")
+        Dim componentDoc As Inventor.Document
         Dim oSelSet As Inventor.SelectSet
         oSelSet = odoc.SelectSet
         ' There is no Case Else, so document types other than assembly, part and drawing are
@@ -22,8 +22,8 @@ Partial Public Class DORDERIXForm
                     If oSelSet(1).Type = Inventor.ObjectTypeEnum.kComponentOccurrenceObject Then
                         Dim ocomp As Inventor.ComponentOccurrence = oSelSet(1)
                         Dim odef As Inventor.ComponentDefinition = ocomp.Definition
-                        oDrawDoc = odef.Document
-                        SetToTextBox(oDrawDoc, InfoType)
+                        componentDoc = odef.Document
+                        SetToTextBox(componentDoc, InfoType)
                     End If
 
                     ' A component picked inside a subassembly arrives as a proxy, so it needs its
@@ -31,8 +31,8 @@ Partial Public Class DORDERIXForm
                     If oSelSet(1).Type = Inventor.ObjectTypeEnum.kComponentOccurrenceProxyObject Then
                         Dim ocomp As Inventor.ComponentOccurrenceProxy = oSelSet(1)
                         Dim odef As Inventor.ComponentDefinition = ocomp.Definition
-                        oDrawDoc = odef.Document
-                        SetToTextBox(oDrawDoc, InfoType)
+                        componentDoc = odef.Document
+                        SetToTextBox(componentDoc, InfoType)
                     End If
                 End If
                 If oSelSet.Count = 0 Then
@@ -64,28 +64,28 @@ Partial Public Class DORDERIXForm
                             oBalloon = oSelSet(1)
                             Dim ball As Inventor.BalloonValueSet
                             For Each ball In oBalloon.BalloonValueSets
-                                Dim ps As Inventor.DrawingBOMRow
-                                ps = ball.ReferencedRow
+                                Dim drawingBomRow As Inventor.DrawingBOMRow
+                                drawingBomRow = ball.ReferencedRow
                                 ' Custom parts-list rows are skipped before BOMRow is read. Label
                                 ' 300 sits at the end of the loop body, so this GoTo acts as
                                 ' "continue" with the next value set.
-                                If ps.Custom Then
+                                If drawingBomRow.Custom Then
                                     GoTo 300
                                 End If
                                 Dim row As Inventor.BOMRow
-                                row = ps.BOMRow
-                                Dim Mybomrow As Inventor.ComponentDefinitionsEnumerator
-                                Mybomrow = row.ComponentDefinitions
+                                row = drawingBomRow.BOMRow
+                                Dim rowCompDefs As Inventor.ComponentDefinitionsEnumerator
+                                rowCompDefs = row.ComponentDefinitions
                                 ' Virtual rows are skipped too. ComponentDefinitions has already
                                 ' been read at this point, but it is never enumerated for them.
-                                If ps.Virtual Then
+                                If drawingBomRow.Virtual Then
                                     GoTo 300
                                 End If
                                 ' One BOM row can carry several component definitions. Each one is
                                 ' passed to SetToTextBox in turn, in enumeration order.
-                                For Each compentDef As Inventor.ComponentDefinition In Mybomrow
-                                    oDrawDoc = compentDef.Document
-                                    SetToTextBox(oDrawDoc, InfoType)
+                                For Each compentDef As Inventor.ComponentDefinition In rowCompDefs
+                                    componentDoc = compentDef.Document
+                                    SetToTextBox(componentDoc, InfoType)
                                 Next
 300:
                             Next
@@ -128,7 +128,7 @@ Partial Public Class DORDERIXForm
             Dim odoc As Inventor.Document
             odoc = g_inventorApplication.ActiveDocument
 
-            GetdateFromDocument(odoc)
+            GetDataFromDocument(odoc)
 
 
         End If
@@ -236,25 +236,23 @@ Partial Public Class DORDERIXForm
         For Each oSheet As Inventor.Sheet In oDoc.Sheets
             oSheet.Activate()
             For Each oPartlist As Inventor.PartsList In oSheet.PartsLists
-                For Each pcolumns As Inventor.PartsListColumn In oPartlist.PartsListColumns
-                    Dim j As Double
-                    j = pcolumns.Width
-                    Dim pcolu As String
-                    pcolu = pcolumns.Title
-                    Select Case pcolu
+                For Each plColumn As Inventor.PartsListColumn In oPartlist.PartsListColumns
+                    Dim columnWidth As Double
+                    columnWidth = plColumn.Width
+                    Select Case plColumn.Title
                         Case "代          号"
                             ' The Inventor API reports lengths in centimetres, and the factor 10
                             ' shows the value in millimetres. For example, a width of 2.5 becomes
                             ' 25.
-                            Daihao_Nud.Text = j * 10
+                            Daihao_Nud.Text = columnWidth * 10
 
                         Case "名     称"
-                            Mingcheng_Nud.Text = j * 10
+                            Mingcheng_Nud.Text = columnWidth * 10
                         Case "材   料"
-                            Cailiao_Nud.Text = j * 10
+                            Cailiao_Nud.Text = columnWidth * 10
 
                         Case "备 注"
-                            Beizhu_Nud.Text = j * 10
+                            Beizhu_Nud.Text = columnWidth * 10
 
                     End Select
                 Next
@@ -290,7 +288,7 @@ Partial Public Class DORDERIXForm
 
     ''' <summary>
     ''' Each single-field read reloads just that field from the active document, through the
-    ''' InfoType key passed to GetdateFromDocument.
+    ''' InfoType key passed to GetDataFromDocument.
     ''' </summary>
     Private Sub OnlyDaihaoButton_Click(sender As Object, e As EventArgs) Handles OnlyDaihaoButton.Click
         If g_inventorApplication.Documents.Count = 0 Then
@@ -301,7 +299,7 @@ Partial Public Class DORDERIXForm
         Dim odoc As Inventor.Document
         odoc = g_inventorApplication.ActiveDocument
 
-        Me.GetdateFromDocument(odoc, "daihao")
+        Me.GetDataFromDocument(odoc, "daihao")
         OnlyDaihaoButton.Visible = False
     End Sub
 
@@ -320,7 +318,7 @@ Partial Public Class DORDERIXForm
         Dim odoc As Inventor.Document
         odoc = g_inventorApplication.ActiveDocument
 
-        Me.GetdateFromDocument(odoc, "mingcheng")
+        Me.GetDataFromDocument(odoc, "mingcheng")
         OnlyMingChengButton.Visible = False
     End Sub
 
@@ -339,7 +337,7 @@ Partial Public Class DORDERIXForm
         Dim odoc As Inventor.Document
         odoc = g_inventorApplication.ActiveDocument
 
-        Me.GetdateFromDocument(odoc, "zhongliang")
+        Me.GetDataFromDocument(odoc, "zhongliang")
         OnlyMassButton.Visible = False
     End Sub
 
@@ -358,7 +356,7 @@ Partial Public Class DORDERIXForm
         Dim odoc As Inventor.Document
         odoc = g_inventorApplication.ActiveDocument
 
-        Me.GetdateFromDocument(odoc, "beizhu")
+        Me.GetDataFromDocument(odoc, "beizhu")
         OnlyBeiZhuButton.Visible = False
     End Sub
 
@@ -377,7 +375,7 @@ Partial Public Class DORDERIXForm
         Dim odoc As Inventor.Document
         odoc = g_inventorApplication.ActiveDocument
 
-        Me.GetdateFromDocument(odoc, "sheji")
+        Me.GetDataFromDocument(odoc, "sheji")
         OnlySheJiButton.Visible = False
     End Sub
 
@@ -492,10 +490,10 @@ Partial Public Class DORDERIXForm
 
     Private Sub ChooseMaterialButton_Click(sender As Object, e As EventArgs) Handles ChooseMaterialButton.Click
 
-        Dim SuofangForm As New CaiLiaoForm
+        Dim materialForm As New CaiLiaoForm
         ' The Inventor main window is passed as owner, so the material form stays over Inventor.
         ' It is shown modeless, so this handler returns at once.
-        SuofangForm.Show(New WindowWrapper(g_inventorApplication.MainFrameHWND))
+        materialForm.Show(New WindowWrapper(g_inventorApplication.MainFrameHWND))
 
 
     End Sub
@@ -510,7 +508,7 @@ Partial Public Class DORDERIXForm
         Dim odoc As Inventor.Document
         odoc = g_inventorApplication.ActiveDocument
 
-        Me.GetdateFromDocument(odoc, "cailiao")
+        Me.GetDataFromDocument(odoc, "cailiao")
 
         OnlyCailiaoButton.Visible = False
     End Sub
@@ -532,7 +530,7 @@ Partial Public Class DORDERIXForm
         Dim odoc As Inventor.Document
         odoc = g_inventorApplication.ActiveDocument
 
-        Me.GetdateFromDocument(odoc, "biaozhu")
+        Me.GetDataFromDocument(odoc, "biaozhu")
         OnlyBiaoZhuButton.Visible = False
     End Sub
 
@@ -551,7 +549,7 @@ Partial Public Class DORDERIXForm
         Dim odoc As Inventor.Document
         odoc = g_inventorApplication.ActiveDocument
 
-        WriteDateToDocument(odoc, "cailiao")
+        WriteDataToDocument(odoc, "cailiao")
 
         OnlyWriteCaiLiaoButton.Visible = False
     End Sub
@@ -565,7 +563,7 @@ Partial Public Class DORDERIXForm
         Dim odoc As Inventor.Document
         odoc = g_inventorApplication.ActiveDocument
 
-        WriteDateToDocument(odoc, "biaozhu")
+        WriteDataToDocument(odoc, "biaozhu")
 
         OnlyWriteBiaoZhuButton.Visible = False
     End Sub
@@ -579,7 +577,7 @@ Partial Public Class DORDERIXForm
         Dim odoc As Inventor.Document
         odoc = g_inventorApplication.ActiveDocument
 
-        WriteDateToDocument(odoc, "daihao")
+        WriteDataToDocument(odoc, "daihao")
 
         OnlyWriteDaihaoButton.Visible = False
     End Sub
@@ -593,7 +591,7 @@ Partial Public Class DORDERIXForm
         Dim odoc As Inventor.Document
         odoc = g_inventorApplication.ActiveDocument
 
-        WriteDateToDocument(odoc, "mingcheng")
+        WriteDataToDocument(odoc, "mingcheng")
 
         OnlyWriteMingChengButton.Visible = False
     End Sub
@@ -607,7 +605,7 @@ Partial Public Class DORDERIXForm
         Dim odoc As Inventor.Document
         odoc = g_inventorApplication.ActiveDocument
 
-        WriteDateToDocument(odoc, "zhongliang")
+        WriteDataToDocument(odoc, "zhongliang")
 
         OnlyWriteMassButton.Visible = False
     End Sub
@@ -621,7 +619,7 @@ Partial Public Class DORDERIXForm
         Dim odoc As Inventor.Document
         odoc = g_inventorApplication.ActiveDocument
 
-        WriteDateToDocument(odoc, "beizhu")
+        WriteDataToDocument(odoc, "beizhu")
 
         OnlyWriteBeiZhuButton.Visible = False
     End Sub
@@ -635,7 +633,7 @@ Partial Public Class DORDERIXForm
         Dim odoc As Inventor.Document
         odoc = g_inventorApplication.ActiveDocument
 
-        WriteDateToDocument(odoc, "sheji")
+        WriteDataToDocument(odoc, "sheji")
 
         OnlyWriteSheJiButton.Visible = False
     End Sub
@@ -647,9 +645,7 @@ Partial Public Class DORDERIXForm
             MsgBox("请打开零件文档")
             Exit Sub
         End If
-        Dim oAt As Inventor.DocumentTypeEnum
-        oAt = g_inventorApplication.ActiveDocument.DocumentType
-        If oAt <> Inventor.DocumentTypeEnum.kDrawingDocumentObject Then
+        If g_inventorApplication.ActiveDocument.DocumentType <> Inventor.DocumentTypeEnum.kDrawingDocumentObject Then
             MsgBox("请打开工程图。")
 
             Exit Sub
@@ -658,11 +654,7 @@ Partial Public Class DORDERIXForm
         ' drawing's PrintManager, so it shows the printer that manager reports after the call.
         printer.PrinterName = Printer_ComboBox.Text
         printer.PrintA4()
-        Dim PrintDoc As Inventor.Document
-        PrintDoc = g_inventorApplication.ActiveDocument
-        Dim oPrintManager As Inventor.PrintManager
-        oPrintManager = PrintDoc.PrintManager
-        Printer_ComboBox.Text = oPrintManager.Printer
+        Printer_ComboBox.Text = g_inventorApplication.ActiveDocument.PrintManager.Printer
         printer.PrinterName = Nothing
     End Sub
 
@@ -672,25 +664,16 @@ Partial Public Class DORDERIXForm
             MsgBox("请打开零件文档")
             Exit Sub
         End If
-        Dim oAt As Inventor.DocumentTypeEnum
-        oAt = g_inventorApplication.ActiveDocument.DocumentType
-        If oAt <> Inventor.DocumentTypeEnum.kDrawingDocumentObject Then
+        If g_inventorApplication.ActiveDocument.DocumentType <> Inventor.DocumentTypeEnum.kDrawingDocumentObject Then
             MsgBox("请打开工程图。")
 
             Exit Sub
         End If
-        Dim MyPrintName As String
-        MyPrintName = Printer_ComboBox.Text
-
         ' The A3 print uses the printer named in the combo box, and the box is refreshed the same
         ' way afterwards.
-        DORDERIXModule.A3(MyPrintName)
+        DORDERIXModule.A3(Printer_ComboBox.Text)
 
-        Dim PrintDoc As Inventor.Document
-        PrintDoc = g_inventorApplication.ActiveDocument
-        Dim oPrintManager As Inventor.PrintManager
-        oPrintManager = PrintDoc.PrintManager
-        Printer_ComboBox.Text = oPrintManager.Printer
+        Printer_ComboBox.Text = g_inventorApplication.ActiveDocument.PrintManager.Printer
     End Sub
 
     Private Sub DwgOut_Button_Click(sender As Object, e As EventArgs) Handles DwgOut_Button.Click
@@ -699,10 +682,8 @@ Partial Public Class DORDERIXForm
             Exit Sub
         End If
         Dim odoc As Inventor.Document
-        Dim oAt As Inventor.DocumentTypeEnum
         odoc = g_inventorApplication.ActiveDocument
-        oAt = odoc.DocumentType
-        If oAt <> Inventor.DocumentTypeEnum.kDrawingDocumentObject Then
+        If odoc.DocumentType <> Inventor.DocumentTypeEnum.kDrawingDocumentObject Then
             MsgBox("请打开工程图。")
 
             Exit Sub
@@ -719,7 +700,7 @@ Partial Public Class DORDERIXForm
 
     End Sub
 
-    Private Sub Partslits_Button_Click(sender As Object, e As EventArgs) Handles Partslits_Button.Click
+    Private Sub Partslist_Button_Click(sender As Object, e As EventArgs) Handles Partslist_Button.Click
         Call DORDERIXModule.shengchenmingxi
 
     End Sub
@@ -737,9 +718,7 @@ Partial Public Class DORDERIXForm
             MsgBox("请打开零件文档")
             Exit Sub
         End If
-        Dim oAt As Inventor.DocumentTypeEnum
-        oAt = g_inventorApplication.ActiveDocument.DocumentType
-        If oAt <> Inventor.DocumentTypeEnum.kDrawingDocumentObject Then
+        If g_inventorApplication.ActiveDocument.DocumentType <> Inventor.DocumentTypeEnum.kDrawingDocumentObject Then
             MsgBox("请打开工程图。")
             Exit Sub
         End If

@@ -256,7 +256,7 @@ Partial Public Class DORDERIXForm
             Return
         End If
         Dim openDoc As Document = g_inventorApplication.ActiveDocument
-        GetdateFromDocument(openDoc, "liaohao")
+        GetDataFromDocument(openDoc, "liaohao")
         OnlyLiaohaoButton.Visible = False
     End Sub
 
@@ -268,7 +268,7 @@ Partial Public Class DORDERIXForm
             Return
         End If
         Dim openDoc As Document = g_inventorApplication.ActiveDocument
-        WriteDateToDocument(openDoc, "liaohao")
+        WriteDataToDocument(openDoc, "liaohao")
         OnlyWriteLiaoHaoButton.Visible = False
     End Sub
 
@@ -276,10 +276,10 @@ Partial Public Class DORDERIXForm
         ' An empty part number skips the stock query.
         If LiaoHaoTextBox.Text <> "" Then
 
-            Dim ss As String = BomServerUrl & "/kucun"
+            Dim url As String = BomServerUrl & "/kucun"
 
 
-            Dim oData As String = GetData(ss, LiaoHaoTextBox.Text)
+            Dim oData As String = GetData(url, LiaoHaoTextBox.Text)
 
             MsgBox(oData)
         End If
@@ -320,7 +320,7 @@ Partial Public Class DORDERIXForm
 
         End If
 
-        Dim ss As String = BomServerUrl & "/inv/"
+        Dim url As String = BomServerUrl & "/inv/"
 
 
         Dim oDrawDoc As Document = g_inventorApplication.ActiveDocument
@@ -334,7 +334,7 @@ Partial Public Class DORDERIXForm
         End If
         Dim strJson As String = JsonConvert.SerializeObject(newmx)
 
-        Dim oData As String = PostData(ss, strJson)
+        Dim oData As String = PostData(url, strJson)
         ' Only the exact reply "ok" counts as success; any other reply is shown to the user as it
         ' is.
         If oData = "ok" Then

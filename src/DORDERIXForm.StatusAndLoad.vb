@@ -95,14 +95,12 @@ Partial Public Class DORDERIXForm
         End If
 
         Dim oDoc As Document
-        Dim oAsmDoc As AssemblyDocument
         oDoc = g_inventorApplication.ActiveDocument
 
         If oDoc.DocumentType <> DocumentTypeEnum.kAssemblyDocumentObject Then
             MsgBox("请打开装配体。")
             Exit Sub
         End If
-        oAsmDoc = oDoc
         Dim oOcc As ComponentOccurrence
         ' Waits until the user picks. The leaf filter allows only parts, not subassemblies.
         oOcc = g_inventorApplication.CommandManager.Pick(SelectionFilterEnum.kAssemblyLeafOccurrenceFilter, "选择零部件")

@@ -142,7 +142,7 @@ Public Class DrawingTests
         Dim folder = Cad.Samples(), idw = Write(folder, "ZB-100 机架", "")
         Cad.WithCad({idw}, Sub(app)
                                Dim sheet = Drawing.ActiveSheetObj
-                               Assert.Empty(Dialogs(Sub() Click("Partslits_Button")))
+                               Assert.Empty(Dialogs(Sub() Click("Partslist_Button")))
                                Dim pl = sheet.PLists.Items.Single()
                                Assert.Equal({40, 6.6}, {pl.X, pl.Y})
                                Assert.Equal({"ZB-001", "ZB-010"}, pl.Rows.Select(Function(r) r.Item(2).Value))
@@ -167,9 +167,9 @@ Public Class DrawingTests
         Cad.WithCad({idw}, Sub(app)
                                Assert.Equal({"工程图中没有明细表。"}, Dialogs(Sub() Click("PartslistAl_Button")))
                                app.Docs.Open(Path.Combine(folder, "空白.idw"), True)
-                               Assert.Equal({"工程图中没有模型。"}, Dialogs(Sub() Click("Partslits_Button")))
+                               Assert.Equal({"工程图中没有模型。"}, Dialogs(Sub() Click("Partslist_Button")))
                                app.Docs.Open(Path.Combine(folder, "ZB-002 立柱.ipt"), True)
-                               Assert.Equal({"请打开工程图。", "请打开工程图。", "请打开工程图。", "请打开工程图。"}, Dialogs(Sub() Array.ForEach({"Partslits_Button", "PartslistAl_Button", "SurfaceTexture_Button", "UpdateIdwTemplate_Button"}, AddressOf Click)))
+                               Assert.Equal({"请打开工程图。", "请打开工程图。", "请打开工程图。", "请打开工程图。"}, Dialogs(Sub() Array.ForEach({"Partslist_Button", "PartslistAl_Button", "SurfaceTexture_Button", "UpdateIdwTemplate_Button"}, AddressOf Click)))
                            End Sub)
     End Sub
 
