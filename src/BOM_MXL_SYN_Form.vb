@@ -43,16 +43,14 @@ Public Class BOM_MXL_SYN_Form
         End If
 
 
-        Dim zhankai = res.zhankai
-
         ' Any value other than "是", including empty, leaves the box unchecked.
-        If zhankai = "是" Then
+        If res.zhankai = "是" Then
             zhankai_CheckBox.Checked = True
         Else
             zhankai_CheckBox.Checked = False
         End If
     End Sub
-    Private Sub Load_curren_mx()
+    Private Sub Load_current_mx()
         MxbDataGridView.Rows.Clear()
         Dim oDrawDoc As Inventor.DrawingDocument = g_inventorApplication.ActiveDocument
 
@@ -142,6 +140,6 @@ Public Class BOM_MXL_SYN_Form
 
 
     Private Sub GetMX_Button_Click(sender As Object, e As EventArgs) Handles GetMX_Button.Click
-        Load_curren_mx()
+        Load_current_mx()
     End Sub
 End Class

@@ -5,7 +5,7 @@ Imports System.IO.Directory
 ''' rows be opened or toggled.
 ''' </summary>
 Public Class BOM_ZONG_C_Form
-    Private ActiveDoc_filepath As String = ""
+    Private Model_filepath As String = ""
     Private Sub BOM_ZONG_C_Form_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim odoc = g_inventorApplication.ActiveDocument
         If odoc.ReferencedDocuments.Count = 0 Then
@@ -14,13 +14,12 @@ Public Class BOM_ZONG_C_Form
             Exit Sub
         End If
         ' Inventor collections are 1-based, so this is the first referenced document.
-        Dim selected_odoc = odoc.ReferencedDocuments.Item(1)
+        Dim model_doc = odoc.ReferencedDocuments.Item(1)
         Dim doc_inf = New clsDocInfo
-        doc_inf.odoc = selected_odoc
-        Dim daihao = doc_inf.DaiHao
-        TextBox1.Text = daihao
+        doc_inf.odoc = model_doc
+        TextBox1.Text = doc_inf.DaiHao
         count_Label.Text = ""
-        ActiveDoc_filepath = selected_odoc.FullFileName
+        Model_filepath = model_doc.FullFileName
 
     End Sub
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
@@ -31,7 +30,7 @@ Public Class BOM_ZONG_C_Form
         ' Always 0 here, because the grid has no new-row placeholder (AllowUserToAddRows is
         ' False).
         Dim rows_now = MxbDataGridView.Rows.Count
-        Dim zcmx_ls = DORDERIXModule.Get_zcmx_from_server(New ZCMingxi() With {.path = ActiveDoc_filepath})
+        Dim zcmx_ls = DORDERIXModule.Get_zcmx_from_server(New ZCMingxi() With {.path = Model_filepath})
         If zcmx_ls Is Nothing Then
             MsgBox("没有找到结果")
             Exit Sub
@@ -94,9 +93,8 @@ Public Class BOM_ZONG_C_Form
                     Dim daihao As String = MxbDataGridView.Item(1, e.RowIndex).Value
                     Dim path As String = MxbDataGridView.Item(10, e.RowIndex).Value
                     Dim state = DORDERIXModule.Check_zhumx_state(path, daihao)
-                    Dim zhankai = state.zhankai
                     ' "是" matches the first item of the zhankai column.
-                    If zhankai = "是" Then
+                    If state.zhankai = "是" Then
                         For Each toolmenu As ToolStripMenuItem In ContextMenuStrip_row.Items
                             If toolmenu.Name = "T2ToolStripMenuItem" Then
                                 toolmenu.Text = "取消展开"
@@ -141,10 +139,10 @@ Public Class BOM_ZONG_C_Form
 
     Private Sub daochu_Button_Click(sender As Object, e As EventArgs) Handles daochu_Button.Click
         Dim odoc = g_inventorApplication.ActiveDocument
-        Dim selected_odoc = odoc.ReferencedDocuments.Item(1)
+        Dim model_doc = odoc.ReferencedDocuments.Item(1)
         Dim toexc = New ClsOutToExcel
         Try
-            toexc.Daochu(MxbDataGridView, selected_odoc)
+            toexc.Daochu(MxbDataGridView, model_doc)
         Finally
             toexc.Dispose()
         End Try

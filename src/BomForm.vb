@@ -60,8 +60,8 @@ Public Class BomForm
                 Dim ozimx As New ZiMingxi()
 
 
-                Dim kolumn_c As Long = opartslist.PartsListColumns.Count
-                For i As Long = 1 To kolumn_c
+                Dim column_c As Long = opartslist.PartsListColumns.Count
+                For i As Long = 1 To column_c
 
                     Dim odata As String = orow.Item(i).Value
                     Dim ctitle As String = RemoveWhitespace(opartslist.PartsListColumns(i).Title)
@@ -126,8 +126,8 @@ Public Class BomForm
 
                 Dim omx As New ExpandableMingxi()
 
-                Dim kolumn_c As Long = opartslist.PartsListColumns.Count
-                For i As Long = 1 To kolumn_c
+                Dim column_c As Long = opartslist.PartsListColumns.Count
+                For i As Long = 1 To column_c
 
                     Dim odata As String = orow.Item(i).Value
                     Dim ctitle As String = RemoveWhitespace(opartslist.PartsListColumns(i).Title)
@@ -156,9 +156,8 @@ Public Class BomForm
 
                 omx.path = PartslistRow_to_filename(orow)
 
-                Dim idw_fname As String = PartslistRow_to_filename(orow)
                 ' Same file with the extension swapped, e.g. "A100.iam" becomes "A100.idw".
-                Dim dw_fname As String = System.IO.Path.ChangeExtension(idw_fname, "idw")
+                Dim dw_fname As String = System.IO.Path.ChangeExtension(PartslistRow_to_filename(orow), "idw")
                 Dim check_file As New Cls_OpenVault
                 omx.idw = check_file.Check_file_exist_by_path(dw_fname)
 
@@ -247,8 +246,7 @@ Public Class BomForm
                             End If
                         End If
 
-                        Dim item_text As String = "当前处理：" & daihao & " " & mingcheng
-                        oProgressBar.Message = item_text
+                        oProgressBar.Message = "当前处理：" & daihao & " " & mingcheng
                         oProgressBar.UpdateProgress()
 
 
@@ -319,14 +317,14 @@ Public Class BomForm
         Next
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles all_select_Button.Click
+    Private Sub all_select_Button_Click(sender As Object, e As EventArgs) Handles all_select_Button.Click
         Dim dgv_row_c As Integer = MxbDataGridView.Rows.Count
         For i = 0 To dgv_row_c - 1
             MxbDataGridView("check", i).Value = True
         Next
     End Sub
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles unselect_all_Button.Click
+    Private Sub unselect_all_Button_Click(sender As Object, e As EventArgs) Handles unselect_all_Button.Click
         Dim dgv_row_c As Integer = MxbDataGridView.Rows.Count
         For i = 0 To dgv_row_c - 1
             MxbDataGridView("check", i).Value = False
@@ -470,18 +468,18 @@ Public Class BomForm
 
                 If MxbDataGridView("check", i).Value = True Then
                     Dim xpath As String = MxbDataGridView("path", i).Value
-                    Dim x_iddw_path As String = System.IO.Path.ChangeExtension(xpath, "idw")
+                    Dim x_idw_path As String = System.IO.Path.ChangeExtension(xpath, "idw")
 
 
                     '如果文件夹中有idw,直接读取工程图明细表,保存为json,然后发送到服务器
-                    If ovault.VaultIdwExist(x_iddw_path) Then
+                    If ovault.VaultIdwExist(x_idw_path) Then
 
                         g_inventorApplication.SilentOperation = True
 
                         '打开关联的工程图文件,读取明细表,保存为json,然后发送到服务器
                         Dim oDrawDoc As DrawingDocument
 
-                        oDrawDoc = g_inventorApplication.Documents.Open(x_iddw_path, False)
+                        oDrawDoc = g_inventorApplication.Documents.Open(x_idw_path, False)
 
                         Try
                             ' On failure the row is marked as failed, the drawing is closed and
@@ -562,8 +560,7 @@ Public Class BomForm
                         idw_types = "工程图明细栏数据"
                     End If
 
-                    Dim ds As String = "当前发送：" + MxbDataGridView("daihao", i).Value + " " + MxbDataGridView("mingcheng", i).Value + " " + idw_types
-                    oProgressBar.Message = ds
+                    oProgressBar.Message = "当前发送：" + MxbDataGridView("daihao", i).Value + " " + MxbDataGridView("mingcheng", i).Value + " " + idw_types
                     oProgressBar.UpdateProgress()
 
                 End If

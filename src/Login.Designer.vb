@@ -22,7 +22,7 @@ Partial Class LOGIN
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.Button_Vault_Sure = New System.Windows.Forms.Button()
+        Me.Button_Login = New System.Windows.Forms.Button()
         Me.TextBox_user = New System.Windows.Forms.TextBox()
         Me.TextBox_pass = New System.Windows.Forms.TextBox()
         Me.Label_user = New System.Windows.Forms.Label()
@@ -32,15 +32,15 @@ Partial Class LOGIN
         Me.Button_Logout = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         '
-        'Button_Vault_Sure
+        'Button_Login
         '
-        Me.Button_Vault_Sure.Location = New System.Drawing.Point(109, 100)
-        Me.Button_Vault_Sure.Margin = New System.Windows.Forms.Padding(4, 5, 4, 5)
-        Me.Button_Vault_Sure.Name = "Button_Vault_Sure"
-        Me.Button_Vault_Sure.Size = New System.Drawing.Size(85, 29)
-        Me.Button_Vault_Sure.TabIndex = 2
-        Me.Button_Vault_Sure.Text = "登录"
-        Me.Button_Vault_Sure.UseVisualStyleBackColor = True
+        Me.Button_Login.Location = New System.Drawing.Point(109, 100)
+        Me.Button_Login.Margin = New System.Windows.Forms.Padding(4, 5, 4, 5)
+        Me.Button_Login.Name = "Button_Login"
+        Me.Button_Login.Size = New System.Drawing.Size(85, 29)
+        Me.Button_Login.TabIndex = 2
+        Me.Button_Login.Text = "登录"
+        Me.Button_Login.UseVisualStyleBackColor = True
         '
         'TextBox_user
         '
@@ -121,7 +121,7 @@ Partial Class LOGIN
         Me.Controls.Add(Me.Label_user)
         Me.Controls.Add(Me.TextBox_pass)
         Me.Controls.Add(Me.TextBox_user)
-        Me.Controls.Add(Me.Button_Vault_Sure)
+        Me.Controls.Add(Me.Button_Login)
         Me.Margin = New System.Windows.Forms.Padding(4, 5, 4, 5)
         Me.Name = "LOGIN"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
@@ -131,7 +131,7 @@ Partial Class LOGIN
 
     End Sub
 
-    Friend WithEvents Button_Vault_Sure As Button
+    Friend WithEvents Button_Login As Button
     Friend WithEvents TextBox_user As TextBox
     Friend WithEvents TextBox_pass As TextBox
     Friend WithEvents Label_user As Label

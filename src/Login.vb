@@ -17,7 +17,7 @@ Public Class LOGIN
         InitializeComponent()
 
         ' 在 InitializeComponent() 调用之后添加任何初始化。
-        Me.AcceptButton = Button_Vault_Sure
+        Me.AcceptButton = Button_Login
     End Sub
 
     ''' <summary>
@@ -50,7 +50,7 @@ Public Class LOGIN
                                          c.Text = ""
                                          c.Enabled = True
                                      End Sub)
-        SafeSetControl(Button_Vault_Sure, Sub(c)
+        SafeSetControl(Button_Login, Sub(c)
                                               c.Enabled = True
                                               c.Visible = True
                                           End Sub)
@@ -70,14 +70,14 @@ Public Class LOGIN
     Private Sub TextBox_pass_KeyDown(sender As Object, e As KeyEventArgs) Handles TextBox_pass.KeyDown
         If e.KeyCode = Keys.Enter Then
             ' 触发登录按钮事件
-            Me.Button_Vault_Sure.PerformClick()
+            Me.Button_Login.PerformClick()
             ' PerformClick does nothing while the button is disabled or hidden, so Enter cannot
             ' start a second login during one in progress.
             e.SuppressKeyPress = True
         End If
     End Sub
 
-    Private Async Sub SETTINGFORM_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Async Sub LOGIN_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
 
         ' “记住密码”逻辑，只要有登录记录就自动填充用户名等资料。
@@ -93,7 +93,7 @@ Public Class LOGIN
                                              c.Text = LastLoginEmail
                                              c.Enabled = False
                                          End Sub)
-            SafeSetControl(Button_Vault_Sure, Sub(c) c.Visible = False)
+            SafeSetControl(Button_Login, Sub(c) c.Visible = False)
             ' When UserType is empty the message starts with a space.
             SafeSetControl(lblStatus, Sub(c) c.Text = $"{Globals.UserType} 已经登入")
 
@@ -108,7 +108,7 @@ Public Class LOGIN
                                              c.Text = ""
                                              c.Enabled = True
                                          End Sub)
-            SafeSetControl(Button_Vault_Sure, Sub(c) c.Visible = True)
+            SafeSetControl(Button_Login, Sub(c) c.Visible = True)
             SafeSetControl(lblStatus, Sub(c) c.Text = "")
             ' Masking is set only on this branch, so the email in the other branch is shown
             ' unmasked.
@@ -118,11 +118,11 @@ Public Class LOGIN
 
     End Sub
 
-    Private Async Sub Button_Vault_Sure_Click(sender As Object, e As EventArgs) Handles Button_Vault_Sure.Click
+    Private Async Sub Button_Login_Click(sender As Object, e As EventArgs) Handles Button_Login.Click
         ' The button is disabled before anything else so repeated clicks cannot start a second
         ' request. The early return and the end of the handler both re-enable it.
         SafeSetControl(lblStatus, Sub(c) c.Text = "正在登录...")
-        SafeSetControl(Button_Vault_Sure, Sub(c) c.Enabled = False)
+        SafeSetControl(Button_Login, Sub(c) c.Enabled = False)
 
         Dim username = TextBox_user.Text.Trim()
         Dim password = TextBox_pass.Text
@@ -130,7 +130,7 @@ Public Class LOGIN
         ' Only the user name is trimmed. The password is sent exactly as typed.
         If username = "" Or password = "" Then
             SafeSetControl(lblStatus, Sub(c) c.Text = "请输入用户名和密码")
-            SafeSetControl(Button_Vault_Sure, Sub(c) c.Enabled = True)
+            SafeSetControl(Button_Login, Sub(c) c.Enabled = True)
             Return
         End If
 
@@ -209,7 +209,7 @@ Public Class LOGIN
         Catch ex As Exception
             SafeSetControl(lblStatus, Sub(c) c.Text = "网络错误：" & ex.Message)
         End Try
-        SafeSetControl(Button_Vault_Sure, Sub(c) c.Enabled = True)
+        SafeSetControl(Button_Login, Sub(c) c.Enabled = True)
     End Sub
 
     Private Async Function GetUserInfoAsync(token As String) As Task(Of Dictionary(Of String, Object))
@@ -230,8 +230,7 @@ Public Class LOGIN
         ' The body is read before the status check, so it is consumed on every path.
         Dim respStr = Await response.Content.ReadAsStringAsync()
         If response.IsSuccessStatusCode Then
-            Dim jsonResult = JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(respStr)
-            Return jsonResult
+            Return JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(respStr)
         Else
             Return Nothing
         End If

@@ -29,7 +29,7 @@ Public Sub New()
 End Sub
 
     ' 窗体加载事件
-    Private Sub NewFileForm_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub NewFile_Load(sender As Object, e As EventArgs) Handles Me.Load
         RadioButtonPart.Checked = True
         RadioButtonDefaultTemplate.Checked = True
         SetTemplateControlsEnabled(False)
@@ -230,7 +230,7 @@ End Sub
         Dim asDoc As clsDocInfo = Nothing
 
         Dim oDaihao = TextBoxPartNo.Text.Trim
-        Dim oMingchendd = TextBoxDescription.Text.Trim
+        Dim oMingcheng = TextBoxDescription.Text.Trim
 
         Try
             ' False creates the document without showing it; it is shown only after it is saved
@@ -262,7 +262,7 @@ End Sub
                 asDoc = New clsDocInfo With {
                     .odoc = newDoc,
                     .DaiHao = oDaihao,
-                    .MingCheng = oMingchendd
+                    .MingCheng = oMingcheng
                     }
             End If
 
@@ -287,7 +287,7 @@ End Sub
                 If CheckBoxAsFileName.Checked AndAlso asDoc IsNot Nothing AndAlso OnLineMode() AndAlso Not String.IsNullOrEmpty(oDaihao) Then
                     ' 离线状态无法访问服务器，只能自己设定文件名！！！
                     ' 成功新建后，更新代号！
-                    Await Task.Run(Sub() UpdatePdmPartNumber(oDaihao, oMingchendd, UserToken))
+                    Await Task.Run(Sub() UpdatePdmPartNumber(oDaihao, oMingcheng, UserToken))
                 End If
                 If Me.InvokeRequired Then
                     Me.Invoke(Sub() Me.Close())

@@ -43,7 +43,7 @@ Public Class WindowTests
                             Dim login = Open(Of LOGIN)()
                             CType(Member(login, "TextBox_user"), TextBox).Text = "demo"
                             CType(Member(login, "TextBox_pass"), TextBox).Text = "demo123"
-                            CType(Member(login, "Button_Vault_Sure"), Button).PerformClick()
+                            CType(Member(login, "Button_Login"), Button).PerformClick()
                             Assert.True(Ui.WaitFor(Function() login.IsDisposed))
                             Assert.Equal({"demo", "demo@localhost", "Pro", "1"}, {LOGIN.LastLoginUser, LOGIN.LastLoginEmail, G.UserType, G.SelnotraUserID})
                             Assert.True(DORDERIXModule.IsUserTokenValid())
@@ -68,7 +68,7 @@ Public Class WindowTests
         Cad.WithCad({}, Sub(app)
                             Dim login As New LOGIN()
                             login.Show()
-                            Dim status = CType(Member(login, "lblStatus"), Label), sure = CType(Member(login, "Button_Vault_Sure"), Button)
+                            Dim status = CType(Member(login, "lblStatus"), Label), sure = CType(Member(login, "Button_Login"), Button)
                             CType(Member(login, "TextBox_user"), TextBox).Text = "demo"
                             sure.PerformClick()
                             Assert.Equal("请输入用户名和密码", status.Text)
