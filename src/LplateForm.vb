@@ -35,8 +35,7 @@ Public Class LplateForm
         invDoc = g_inventorApplication.ActiveDocument
         ' Place Component, run at the end, needs an active assembly.
         If invDoc.DocumentType <> Inventor.DocumentTypeEnum.kAssemblyDocumentObject Then
-            Dim OpenDo
-            OpenDo = MsgBox("当前文档非装配体文档，请打开需要编辑的装配体文件")
+            MsgBox("当前文档非装配体文档，请打开需要编辑的装配体文件")
             Return
         End If
 
@@ -44,7 +43,7 @@ Public Class LplateForm
         '/// Main procedure
         '/// </summary>
         Dim LplateDoc As PartDocument
-        Dim LplateRule As String
+        Dim LplateTemplate As String
         Dim LplateDrawing As String
 
 
@@ -58,7 +57,7 @@ Public Class LplateForm
         '/// </summary>
         '==============================================================================
 
-        LplateRule = template_path & "Lplate.ipt"
+        LplateTemplate = template_path & "Lplate.ipt"
         LplateDrawing = template_path & "Lplate.idw"
 
         '/// <summary>
@@ -66,7 +65,7 @@ Public Class LplateForm
         '/// </summary>
         '==============================================================================
 
-        LplateDoc = g_inventorApplication.Documents.Add(DocumentTypeEnum.kPartDocumentObject, LplateRule, False)
+        LplateDoc = g_inventorApplication.Documents.Add(DocumentTypeEnum.kPartDocumentObject, LplateTemplate, False)
 
         '/// <summary>
         '/// Modify model parameters
@@ -144,13 +143,13 @@ Public Class LplateForm
             ' Copy does not overwrite, so an existing drawing of that name makes it fail.
             System.IO.File.Copy(LplateDrawing, DWGpath)
 
-            Dim competolerance = g_inventorApplication.TransientObjects.CreateNameValueMap
+            Dim openOptions = g_inventorApplication.TransientObjects.CreateNameValueMap
 
             ' References that cannot be found are skipped instead of prompting.
-            competolerance.Add("SkipAllUnresolvedFiles", True)
+            openOptions.Add("SkipAllUnresolvedFiles", True)
 
             Dim oDrawDoc As DrawingDocument
-            oDrawDoc = g_inventorApplication.Documents.OpenWithOptions(DWGpath, competolerance, False)
+            oDrawDoc = g_inventorApplication.Documents.OpenWithOptions(DWGpath, openOptions, False)
 
             Dim Referenced_File As FileDescriptor
             ' The first referenced file of the template drawing is taken to be the part; the
@@ -189,7 +188,7 @@ Fail:
         '/// Main procedure
         '/// </summary>
         Dim LplateDoc As PartDocument
-        Dim LplateRule As String
+        Dim LplateTemplate As String
         Dim LplateDrawing As String
 
 
@@ -200,7 +199,7 @@ Fail:
         '/// </summary>
         '==============================================================================
 
-        LplateRule = template_path & "Lplate.ipt"
+        LplateTemplate = template_path & "Lplate.ipt"
         LplateDrawing = template_path & "Lplate.idw"
 
 
@@ -210,7 +209,7 @@ Fail:
         '==============================================================================
 
 
-        LplateDoc = g_inventorApplication.Documents.Add(DocumentTypeEnum.kPartDocumentObject, LplateRule, False)
+        LplateDoc = g_inventorApplication.Documents.Add(DocumentTypeEnum.kPartDocumentObject, LplateTemplate, False)
 
         '/// <summary>
         '/// Modify model parameters
@@ -276,12 +275,12 @@ Fail:
 
             System.IO.File.Copy(LplateDrawing, DWGpath)
 
-            Dim competolerance = g_inventorApplication.TransientObjects.CreateNameValueMap
+            Dim openOptions = g_inventorApplication.TransientObjects.CreateNameValueMap
 
-            competolerance.Add("SkipAllUnresolvedFiles", True)
+            openOptions.Add("SkipAllUnresolvedFiles", True)
 
             Dim oDrawDoc As DrawingDocument
-            oDrawDoc = g_inventorApplication.Documents.OpenWithOptions(DWGpath, competolerance, False)
+            oDrawDoc = g_inventorApplication.Documents.OpenWithOptions(DWGpath, openOptions, False)
 
             Dim Referenced_File As FileDescriptor
             Referenced_File = oDrawDoc.ReferencedFileDescriptors(1).DocumentDescriptor.ReferencedFileDescriptor

@@ -15,8 +15,8 @@ Public Class Pplate_Form
     ''' dialog.
     ''' </summary>
     Private Sub Return_Button_Click(sender As Object, e As EventArgs) Handles Return_Button.Click
-        Dim sf = New SheetMetalForm
-        sf.Show(New WindowWrapper(g_inventorApplication.MainFrameHWND))
+        Dim sheetMetalDialog = New SheetMetalForm
+        sheetMetalDialog.Show(New WindowWrapper(g_inventorApplication.MainFrameHWND))
         Me.Close()
     End Sub
 
@@ -66,10 +66,10 @@ Public Class Pplate_Form
                 PpartDoc = Nothing '已关闭，Fail 不再关闭
                 If IDW_CheckBox.Checked = True Then '同时生成工程图
                     ' For example plate1.ipt gives plate1.idw in the same folder.
-                    Dim iedw_FilePath As String = Path.ChangeExtension(savepath, ".idw") '同路径下修改后缀
+                    Dim idw_FilePath As String = Path.ChangeExtension(savepath, ".idw") '同路径下修改后缀
                     ' File.Copy does not overwrite, so an existing drawing with that name raises
                     ' an error, which goes to Fail and leaves that drawing as it is.
-                    File.Copy(idw_path, iedw_FilePath) '复制文件
+                    File.Copy(idw_path, idw_FilePath) '复制文件
                     '如果有未解决文件，直接采用New选项生成idw，然后选择
 
                     Dim optionsMap As Inventor.NameValueMap = g_inventorApplication.TransientObjects.CreateNameValueMap
@@ -77,7 +77,7 @@ Public Class Pplate_Form
                     ' files lets it open without a prompt.
                     optionsMap.Add("SkipAllUnresolvedFiles", True)
                     Dim DrawingDoc As Inventor.DrawingDocument '工程图变量
-                    DrawingDoc = g_inventorApplication.Documents.OpenWithOptions(iedw_FilePath, optionsMap, False) '打开文件
+                    DrawingDoc = g_inventorApplication.Documents.OpenWithOptions(idw_FilePath, optionsMap, False) '打开文件
                     ' The part must already be saved here, because the drawing's first referenced
                     ' file is repointed to it.
                     Dim FileDes = DrawingDoc.ReferencedFileDescriptors.Item(1).DocumentDescriptor.ReferencedFileDescriptor
@@ -145,14 +145,14 @@ Fail:
                         PpartDoc.Close(True)
                         PpartDoc = Nothing '已关闭，Fail 不再关闭
                         If IDW_CheckBox.Checked = True Then '同时生成工程图
-                            Dim iedw_FilePath As String = Path.ChangeExtension(savepath, ".idw") '同路径下修改后缀
-                            File.Copy(idw_path, iedw_FilePath) '复制文件
+                            Dim idw_FilePath As String = Path.ChangeExtension(savepath, ".idw") '同路径下修改后缀
+                            File.Copy(idw_path, idw_FilePath) '复制文件
                             '如果有未解决文件，直接采用New选项生成idw，然后选择
 
                             Dim optionsMap As Inventor.NameValueMap = g_inventorApplication.TransientObjects.CreateNameValueMap
                             optionsMap.Add("SkipAllUnresolvedFiles", True)
                             Dim DrawingDoc As Inventor.DrawingDocument '工程图变量
-                            DrawingDoc = g_inventorApplication.Documents.OpenWithOptions(iedw_FilePath, optionsMap, False) '打开文件
+                            DrawingDoc = g_inventorApplication.Documents.OpenWithOptions(idw_FilePath, optionsMap, False) '打开文件
                             Dim FileDes = DrawingDoc.ReferencedFileDescriptors.Item(1).DocumentDescriptor.ReferencedFileDescriptor
                             FileDes.ReplaceReference(savepath)
 

@@ -4,20 +4,20 @@ Public Class SheetMetalForm
     ''' then closes this chooser.
     ''' </summary>
     Private Sub Lplate_PictureBox_Click(sender As Object, e As EventArgs) Handles Lplate_PictureBox.Click
-        Dim ml = New LplateForm
-        ml.Show(New WindowWrapper(g_inventorApplication.MainFrameHWND))
+        Dim lplateDialog = New LplateForm
+        lplateDialog.Show(New WindowWrapper(g_inventorApplication.MainFrameHWND))
         Me.Close() '关闭窗口
     End Sub
 
     Private Sub Pplate_PictureBox_Click(sender As Object, e As EventArgs) Handles Pplate_PictureBox.Click
-        Dim mp = New Pplate_Form
-        mp.Show(New WindowWrapper(g_inventorApplication.MainFrameHWND))
+        Dim pplateDialog = New Pplate_Form
+        pplateDialog.Show(New WindowWrapper(g_inventorApplication.MainFrameHWND))
         Me.Close() '关闭窗口
     End Sub
 
     Private Sub Uplate_PictureBox_Click(sender As Object, e As EventArgs) Handles Uplate_PictureBox.Click
-        Dim mu = New Uplate_Form
-        mu.Show(New WindowWrapper(g_inventorApplication.MainFrameHWND))
+        Dim uplateDialog = New Uplate_Form
+        uplateDialog.Show(New WindowWrapper(g_inventorApplication.MainFrameHWND))
         Me.Close() '关闭窗口
     End Sub
 End Class

@@ -44,18 +44,18 @@ Public Class Uplate_Form
 
         OParameter(oPartDoc, "厚度").Expression = T_TextBox.Text
 
-        Dim partdoc_filename As FileDialog = Nothing
-        g_inventorApplication.CreateFileDialog(partdoc_filename)
-        partdoc_filename.Filter = "Inventor Files (*.ipt)|*.ipt|All Files (*.*)|*.*"
+        Dim saveDialog As FileDialog = Nothing
+        g_inventorApplication.CreateFileDialog(saveDialog)
+        saveDialog.Filter = "Inventor Files (*.ipt)|*.ipt|All Files (*.*)|*.*"
 
-        partdoc_filename.FilterIndex = 1
-        partdoc_filename.DialogTitle = "保存U型板为"
-        partdoc_filename.InitialDirectory = "C:\Temp"
-        partdoc_filename.CancelError = True
+        saveDialog.FilterIndex = 1
+        saveDialog.DialogTitle = "保存U型板为"
+        saveDialog.InitialDirectory = "C:\Temp"
+        saveDialog.CancelError = True
         ' Because CancelError is True, cancelling the save dialog raises an error, which the
         ' Err.Number check below catches; after it, a failing step goes to Fail again.
         On Error Resume Next
-        partdoc_filename.ShowSave()
+        saveDialog.ShowSave()
 
         If Err.Number <> 0 Then
             ' Cancelled: close the unsaved part without saving and turn prompts back on.
@@ -65,9 +65,9 @@ Public Class Uplate_Form
         End If
         On Error GoTo Fail
 
-        If partdoc_filename.FileName = "" Then Exit Sub
+        If saveDialog.FileName = "" Then Exit Sub
         Dim ipt_filepath As String
-        ipt_filepath = partdoc_filename.FileName
+        ipt_filepath = saveDialog.FileName
 
         oPartDoc.Update()
         ' After this, the document lives at the chosen path. Closing with True skips the save
@@ -149,16 +149,16 @@ Fail:
 
         OParameter(oPartDoc, "厚度").Expression = T_TextBox.Text
 
-        Dim partdoc_filename As FileDialog = Nothing
-        g_inventorApplication.CreateFileDialog(partdoc_filename)
-        partdoc_filename.Filter = "Inventor Files (*.ipt)|*.ipt|All Files (*.*)|*.*"
+        Dim saveDialog As FileDialog = Nothing
+        g_inventorApplication.CreateFileDialog(saveDialog)
+        saveDialog.Filter = "Inventor Files (*.ipt)|*.ipt|All Files (*.*)|*.*"
 
-        partdoc_filename.FilterIndex = 1
-        partdoc_filename.DialogTitle = "保存U型板为"
-        partdoc_filename.InitialDirectory = "C:\Temp"
-        partdoc_filename.CancelError = True
+        saveDialog.FilterIndex = 1
+        saveDialog.DialogTitle = "保存U型板为"
+        saveDialog.InitialDirectory = "C:\Temp"
+        saveDialog.CancelError = True
         On Error Resume Next
-        partdoc_filename.ShowSave()
+        saveDialog.ShowSave()
 
         If Err.Number <> 0 Then
             oPartDoc.Close(True)
@@ -167,9 +167,9 @@ Fail:
         End If
         On Error GoTo Fail
 
-        If partdoc_filename.FileName = "" Then Exit Sub
+        If saveDialog.FileName = "" Then Exit Sub
         Dim ipt_filepath As String
-        ipt_filepath = partdoc_filename.FileName
+        ipt_filepath = saveDialog.FileName
 
         oPartDoc.Update()
         oPartDoc.SaveAs(ipt_filepath, False)
@@ -204,9 +204,7 @@ Fail:
         oCommandMgr.PostPrivateEvent(PrivateEventTypeEnum.kFileNameEvent, ipt_filepath)
 
         'call placecomponent command
-        Dim oControlDef As ControlDefinition
-        oControlDef = oCommandMgr.ControlDefinitions.Item("AssemblyPlaceComponentCmd")
-        oControlDef.Execute()
+        oCommandMgr.ControlDefinitions.Item("AssemblyPlaceComponentCmd").Execute()
 
         g_inventorApplication.SilentOperation = False
 
