@@ -31,7 +31,7 @@ Public Class CSysXML
             If nnode Is Nothing Then Return "$"
             Dim elem As XmlNode = nnode.SelectSingleNode(element)
             If elem Is Nothing Then Return "$"
-            Return elem.InnerText.ToString()
+            Return elem.InnerText
         Catch ex As Exception
             Return "$"
         End Try

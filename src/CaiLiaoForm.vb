@@ -26,7 +26,7 @@ Public Class CaiLiaoForm
 
     Private Sub Choose(sender As Object, e As EventArgs)
         If MaterialListBox.SelectedItem Is Nothing Then Exit Sub
-        DockWindow.dc.CailiaoTextBox.Text = MaterialListBox.SelectedItem.ToString()
+        DockWindow.PanelForm.CailiaoTextBox.Text = MaterialListBox.SelectedItem.ToString()
         Me.Close()
     End Sub
 End Class

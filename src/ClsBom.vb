@@ -89,7 +89,7 @@ Public Class ClsBom
                 '如果当前子装配体有图纸，不需要查其明细
                 If _expmx.idw = "" Then
                     '非顶层子装配体搜集子明细数据
-                    Dim template As New List(Of ZiMingxi)
+                    Dim childList As New List(Of ZiMingxi)
                     If oRow.ChildRows IsNot Nothing Then
                         For Each oChildRow As BOMRow In oRow.ChildRows
                             Dim oChildCompDef As ComponentDefinition = oChildRow.ComponentDefinitions.Item(1)
@@ -116,10 +116,10 @@ Public Class ClsBom
                                     _zimx.expandable = False
                                 End If
                             End With
-                            template.Add(_zimx)
+                            childList.Add(_zimx)
                         Next
                     End If
-                    _expmx.childlist = template
+                    _expmx.childlist = childList
                 End If
                 asmDoclist.Add(_expmx)
                 oProgressBar.Message = _expmx.daihao

@@ -8,7 +8,7 @@ Module DockWindow
 
     Public oWindow As DockableWindow
     Private addInCLSIDString As String
-    Public dc As DORDERIXForm
+    Public PanelForm As DORDERIXForm
 
     Public IsBrowserVisible As Boolean = True
 
@@ -62,19 +62,19 @@ Module DockWindow
     '/// </summary>
     Public Function CreateChildDialog(oinv As Inventor.Application) As IntPtr
         '// Release any prior existing resources
-        If dc IsNot Nothing Then
+        If PanelForm IsNot Nothing Then
             ' Only one DORDERIXForm is kept; calling this again disposes the earlier one first.
-            dc.Dispose()
-            dc = Nothing
+            PanelForm.Dispose()
+            PanelForm = Nothing
         End If
 
         '/// Dialog class
-        dc = New DORDERIXForm()
+        PanelForm = New DORDERIXForm()
 
         ' Show creates the window handle returned below, with the Inventor main frame as owner.
-        dc.Show(New WindowWrapper(CType(oinv.MainFrameHWND, IntPtr)))
+        PanelForm.Show(New WindowWrapper(CType(oinv.MainFrameHWND, IntPtr)))
 
-        Return dc.Handle
+        Return PanelForm.Handle
     End Function
 
     '/// <summary>

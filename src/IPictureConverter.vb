@@ -20,10 +20,7 @@ Public Class IPictureConverter
     ''' <returns>The Image represented by the IPictureDisp.</returns>
     Public Function GetImageFromIPictureDisp(ByVal objImage As stdole.IPictureDisp) As System.Drawing.Image
 
-        Dim objImg As Image
-        objImg = AxHost.GetPictureFromIPicture(objImage)
-
-        Return objImg
+        Return AxHost.GetPictureFromIPicture(objImage)
 
     End Function
 

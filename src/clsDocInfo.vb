@@ -12,36 +12,36 @@ Public Class clsDocInfo
     ''' <summary>
     ''' item属性
     ''' </summary>
-    ''' <param name="oitem">"描述"</param>
-    ''' <param name="designitem">ItemPart</param>
+    ''' <param name="propName">"描述"</param>
+    ''' <param name="setName">ItemPart</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Default Public Property Invproperty(ByVal oitem As String, ByVal designitem As String) As String
+    Default Public Property Invproperty(ByVal propName As String, ByVal setName As String) As String
         Get
             ' The set lookup runs before On Error Resume Next, so an unknown set name raises to
             ' the caller. Only a missing property inside the set is handled below.
-            Dim partcol As PropertySet = odoc.PropertySets.Item(designitem)
+            Dim propSet As PropertySet = odoc.PropertySets.Item(setName)
             On Error Resume Next
 
-            Dim part = partcol.Item(oitem)
+            Dim prop = propSet.Item(propName)
             If Err.Number <> 0 Then
                 ' The placeholder text is returned in place of the value, so callers cannot tell a
                 ' missing property from one that holds this text.
                 Return "...请尝试提取..."
             Else
-                Return CStr(part.Value)
+                Return CStr(prop.Value)
             End If
         End Get
         Set(ByVal value As String)
-            Dim partcol As PropertySet = odoc.PropertySets.Item(designitem)
+            Dim propSet As PropertySet = odoc.PropertySets.Item(setName)
             On Error Resume Next
-            Dim part = partcol.Item(oitem)
+            Dim prop = propSet.Item(propName)
             If Err.Number <> 0 Then
                 ' A missing property is created with the given value, so setting also works for
                 ' custom properties that do not exist yet.
-                partcol.Add(value, oitem)
+                propSet.Add(value, propName)
             Else
-                part.Value = value
+                prop.Value = value
             End If
         End Set
     End Property
@@ -130,7 +130,7 @@ Public Class clsDocInfo
     Property DaiHao() As String
         Get
             Dim sName As String = System.IO.Path.GetFileNameWithoutExtension(odoc.FullFileName)
-            Dim FileName As String
+            Dim sMingCheng As String
             Dim sDaiHao As String
             ' File names follow "code name", split at a space. Runs of spaces are collapsed first
             ' so no empty piece is taken. "A-100  Bracket" gives code "A-100". Without a space the
@@ -140,10 +140,10 @@ Public Class clsDocInfo
                     sName = Replace(sName, "  ", " ")
                 Loop
                 sDaiHao = sName.Split(" ")(0)
-                FileName = sName.Split(" ")(1)
+                sMingCheng = sName.Split(" ")(1)
 
             Else
-                FileName = sName
+                sMingCheng = sName
                 sDaiHao = ""
             End If
             Return sDaiHao
@@ -162,22 +162,22 @@ Public Class clsDocInfo
     Property MingCheng() As String
         Get
             Dim sName As String = System.IO.Path.GetFileNameWithoutExtension(odoc.FullFileName)
-            Dim FileName As String
-            Dim DaiHao As String
+            Dim sMingCheng As String
+            Dim sDaiHao As String
             ' Only the second piece is kept, so "A-100 Bracket Left" gives "Bracket". A leading
             ' space gives an empty code and the rest as the name.
             If InStr(1, sName, " ") > 0 Then
                 Do While InStr(sName, "  ") <> 0
                     sName = Replace(sName, "  ", " ")
                 Loop
-                DaiHao = sName.Split(" ")(0)
-                FileName = sName.Split(" ")(1)
+                sDaiHao = sName.Split(" ")(0)
+                sMingCheng = sName.Split(" ")(1)
 
             Else
-                FileName = sName
-                DaiHao = ""
+                sMingCheng = sName
+                sDaiHao = ""
             End If
-            Return FileName
+            Return sMingCheng
         End Get
         Set(value As String)
             Me.Invproperty("名称", "Inventor User Defined Properties") = value
@@ -313,19 +313,19 @@ Public Class clsDocInfo
         Get
             ' The first lookup key joins the 代号 and 名称 properties. The key built from 代号 alone is
             ' tried only when the first result is empty.
-            Dim XLD = FormatMate(getipro(Me.odoc, "代号", "Inventor User Defined Properties"))
+            Dim daihaoKey = FormatMate(getipro(Me.odoc, "代号", "Inventor User Defined Properties"))
             Dim selectString = getipro(Me.odoc, "代号", "Inventor User Defined Properties") + getipro(Me.odoc, "名称", "Inventor User Defined Properties")
 
-            Dim xmm = FormatMate(selectString)
-            Dim RResul As String
-            RResul = GetData(BomServerUrl & "/wlapi", xmm)
-            RResul = GetLiaoHao(RResul)
-            If RResul = "" Then
-                RResul = GetData(BomServerUrl & "/wlapi", XLD)
-                RResul = GetLiaoHao(RResul)
-                Return RResul
+            Dim daihaoMingchengKey = FormatMate(selectString)
+            Dim result As String
+            result = GetData(BomServerUrl & "/wlapi", daihaoMingchengKey)
+            result = GetLiaoHao(result)
+            If result = "" Then
+                result = GetData(BomServerUrl & "/wlapi", daihaoKey)
+                result = GetLiaoHao(result)
+                Return result
             Else
-                Return RResul
+                Return result
             End If
 
         End Get
@@ -345,11 +345,9 @@ Public Class clsDocInfo
     ReadOnly Property Thumbnail() As System.Drawing.Image
         Get
             Try
-                Dim IP As stdole.IPictureDisp
-                IP = odoc.Thumbnail
                 ' Any failure reading or converting the thumbnail returns the built-in resource
                 ' image instead of throwing.
-                Return If(PictureConverter.IPictureDispToImage(IP), My.Resources.chinesepic)
+                Return If(PictureConverter.IPictureDispToImage(odoc.Thumbnail), My.Resources.chinesepic)
             Catch ex As Exception
                 Return My.Resources.chinesepic
             End Try

@@ -35,15 +35,15 @@ Public Class clsSelect
 
         Dim oRet As Inventor.ObjectsEnumerator
 
-        Dim num As Object
+        Dim picked As Object
         oRet = oSelectEvents.SelectedEntities
         ' Only the first selected entity is returned. The result is Nothing when the interaction
         ' ends with no selection.
         If oRet.Count > 0 Then
-            num = oRet.Item(1)
+            picked = oRet.Item(1)
 
         Else
-            num = Nothing
+            picked = Nothing
         End If
 
         ' The interaction is stopped and both event objects are released, so the handlers are
@@ -52,6 +52,6 @@ Public Class clsSelect
         oSelectEvents = Nothing
         oInteractEvents = Nothing
 
-        Return num
+        Return picked
     End Function
 End Class

@@ -367,9 +367,9 @@ Namespace DORDERIX
 		'夜间模式
 		Private Sub DarkModeCmd_OnExecute(NameValues As NameValueMap) Handles DarkModeCmd.OnExecute
 			If darkModeEnabled = True Then
-				DORDERIXModule.SwitchTheme(DockWindow.dc, False)
+				DORDERIXModule.SwitchTheme(DockWindow.PanelForm, False)
 			Else
-				DORDERIXModule.SwitchTheme(DockWindow.dc, True)
+				DORDERIXModule.SwitchTheme(DockWindow.PanelForm, True)
 			End If
 			' The flag records the last theme applied by this button and starts False on every
 			' load, so the first click always switches to dark.
@@ -454,8 +454,7 @@ Namespace DORDERIX
 				End If
 			End If
 		
-			Dim invApp = g_inventorApplication
-			Dim commandManager As CommandManager = invApp.CommandManager
+			Dim commandManager As CommandManager = g_inventorApplication.CommandManager
 			Dim selectedBalloons As New List(Of Balloon)
 		
 			' 让用户输入初始序号
@@ -524,10 +523,10 @@ Namespace DORDERIX
 			End If
 			
 			Dim oDrawingDoc As DrawingDocument = DirectCast(oDoc, DrawingDocument)
-			Dim colBOMViewsInSpecifiedPartsLists As Inventor.PartsLists = oDrawingDoc.ActiveSheet.PartsLists
+			Dim sheetPartsLists As Inventor.PartsLists = oDrawingDoc.ActiveSheet.PartsLists
 			
-			If colBOMViewsInSpecifiedPartsLists.Count > 0 Then
-				Dim oPartsList As Inventor.PartsList = colBOMViewsInSpecifiedPartsLists.Item(1)
+			If sheetPartsLists.Count > 0 Then
+				Dim oPartsList As Inventor.PartsList = sheetPartsLists.Item(1)
 				' The item overrides written by the balloon renumbering are saved to the BOM
 				' first, so the sort below orders rows by the new numbers. Only the first parts
 				' list on the active sheet is handled.
@@ -583,8 +582,6 @@ Namespace DORDERIX
 				If Doc.DocumentType <> DocumentTypeEnum.kAssemblyDocumentObject Then
 					MsgBox("请打开装配体。")
 				Else
-					' 获取当前装配体文档
-					Dim asemDoc As AssemblyDocument = DirectCast(g_inventorApplication.ActiveDocument, AssemblyDocument)
 					' 选择零部件
 					Dim oCompOcc As ComponentOccurrence = DirectCast(g_inventorApplication.CommandManager.Pick(SelectionFilterEnum.kAssemblyOccurrenceFilter, "选择零部件"), ComponentOccurrence)
 					
