@@ -805,7 +805,7 @@ Public Class BatchExportForm
     Private Sub QuietExportFlat(filePath As String)
         Dim partDoc As Inventor.Document = Nothing
         Dim flatDrawing As Inventor.DrawingDocument = Nothing
-        Dim tempDxfPath As String = ""
+        Dim tempDrawingPath As String = ""
 
         Try
             partDoc = g_inventorApplication.Documents.Open(filePath, False)
@@ -844,19 +844,18 @@ Public Class BatchExportForm
             opts.Add("SheetMetalFoldedModel", False)
 
             sheet.DrawingViews.AddBaseView(
-                CType(partDoc, Inventor._Document), pt, 1.0,
+                partDoc, pt, 1.0,
                 Inventor.ViewOrientationTypeEnum.kDefaultViewOrientation,
                 Inventor.DrawingViewStyleEnum.kHiddenLineDrawingViewStyle,
                 "",
                 Reflection.Missing.Value,
                 opts)
 
-            ' tempDxfPath holds the temporary drawing path. The GUID keeps repeated or same-named
-            ' parts from colliding in the shared temp folder.
-            tempDxfPath = Path.Combine(Path.GetTempPath(),
+            ' The GUID keeps repeated or same-named parts from colliding in the shared temp folder.
+            tempDrawingPath = Path.Combine(Path.GetTempPath(),
                  Path.GetFileNameWithoutExtension(filePath) & "_" &
                  Guid.NewGuid().ToString("N") & ".flat.idw")
-            flatDrawing.SaveAs(tempDxfPath, False)
+            flatDrawing.SaveAs(tempDrawingPath, False)
 
             Dim oDXFAddIn As Inventor.TranslatorAddIn =
                 CType(g_inventorApplication.ApplicationAddIns.ItemById(
@@ -878,8 +877,8 @@ Public Class BatchExportForm
             If flatDrawing IsNot Nothing Then
                 flatDrawing.Close(False)
                 Try
-                    If Not String.IsNullOrWhiteSpace(tempDxfPath) AndAlso File.Exists(tempDxfPath) Then
-                        File.Delete(tempDxfPath)
+                    If Not String.IsNullOrWhiteSpace(tempDrawingPath) AndAlso File.Exists(tempDrawingPath) Then
+                        File.Delete(tempDrawingPath)
                     End If
                 Catch
                 End Try

@@ -30,8 +30,7 @@ Public Class copyas
         AddinGlobal.lastSelectedPath = Path.GetDirectoryName(workingdocument.FullFileName)
         ' The default new name is the current document's name, so copying without editing it hits
         ' the same-name check in Copy_file.
-        Dim modelnametextboxinput As String = Path.GetFileNameWithoutExtension(workingdocument.FullDocumentName)
-        FileNameTextBox.Text = modelnametextboxinput
+        FileNameTextBox.Text = Path.GetFileNameWithoutExtension(workingdocument.FullDocumentName)
         FileNameTextBox.Focus()
     End Sub
 
@@ -116,31 +115,27 @@ Public Class copyas
 
     End Sub
 
-    Private Sub ProcessFileReplacement(comOcc As ComponentOccurrence,
+    Private Sub ProcessFileReplacement(compOcc As ComponentOccurrence,
                                    originalFilePath As String,
                                    newFileName As String,
                                    targetFolderPath As String)
-        ' The task started below captures these copies.
-        Dim originalFilePath_ As String = originalFilePath
-        Dim newFileName_ As String = newFileName
-        Dim targetFolderPath_ As String = targetFolderPath
-        If originalFilePath_ <> String.Empty Then
-            Dim copyResult As String = Copy_file(originalFilePath_, newFileName_, targetFolderPath_)
+        If originalFilePath <> String.Empty Then
+            Dim copyResult As String = Copy_file(originalFilePath, newFileName, targetFolderPath)
             If copyResult <> "" Then
                 If ReplaceAllCheckBox.Checked Then
                     Try
                         ' Tries Replace2 first and falls back to Replace on any exception, keeping
                         ' the same replace-all flag. True replaces every occurrence of that file,
                         ' False only this occurrence.
-                        comOcc.Replace2(copyResult, True, Type.Missing, True)
+                        compOcc.Replace2(copyResult, True, Type.Missing, True)
                     Catch ex As Exception
-                        comOcc.Replace(copyResult, True)
+                        compOcc.Replace(copyResult, True)
                     End Try
                 Else
                     Try
-                        comOcc.Replace2(copyResult, False, Type.Missing, True)
+                        compOcc.Replace2(copyResult, False, Type.Missing, True)
                     Catch ex As Exception
-                        comOcc.Replace(copyResult, False)
+                        compOcc.Replace(copyResult, False)
                     End Try
                 End If
                 ' Drawing copy and source deletion run off the UI thread; the replacement above
@@ -148,14 +143,14 @@ Public Class copyas
                 Task.Run(Sub()
                              semaphore.Wait()
                              Try
-                                 ProcessIdwFileAndDeleteSource(originalFilePath_, newFileName_, targetFolderPath_)
+                                 ProcessIdwFileAndDeleteSource(originalFilePath, newFileName, targetFolderPath)
                              Finally
                                  semaphore.Release()
                              End Try
                          End Sub)
                 ' Colours only the first row whose path matches, ignoring case. With no match the
                 ' grid is unchanged.
-                UpdateDataGridViewRowColor(originalFilePath_, System.Drawing.Color.Green)
+                UpdateDataGridViewRowColor(originalFilePath, System.Drawing.Color.Green)
             End If
         End If
 
@@ -175,12 +170,11 @@ Public Class copyas
     ''' A drawing with another name or in another folder is not found.
     ''' </summary>
     Private Sub ProcessIdwFileAndDeleteSource(originalFilePath As String, newFileName As String, targetFolderPath As String)
-        Dim originalFilePath_ As String = originalFilePath
-        Dim sourceFolderPath As String = Path.GetDirectoryName(originalFilePath_)
-        Dim sourceFileNameWithoutExtension As String = Path.GetFileNameWithoutExtension(originalFilePath_)
+        Dim sourceFolderPath As String = Path.GetDirectoryName(originalFilePath)
+        Dim sourceFileNameWithoutExtension As String = Path.GetFileNameWithoutExtension(originalFilePath)
         Dim sourceIdwPath As String = Path.Combine(sourceFolderPath, sourceFileNameWithoutExtension & ".idw")
 
-        Dim fileExtension As String = Path.GetExtension(originalFilePath_)
+        Dim fileExtension As String = Path.GetExtension(originalFilePath)
         Dim newFilePath As String = Path.Combine(targetFolderPath, newFileName & fileExtension)
         Dim newIdwPath As String = Path.Combine(targetFolderPath, newFileName & ".idw")
 
@@ -199,7 +193,7 @@ Public Class copyas
                         Dim sourceModelFullName As String = refFileDesc.DocumentDescriptor.ReferencedFileDescriptor.FullFileName
 
                         ' 假定原始模型路径与工作文档路径相匹配
-                        If sourceModelFullName = originalFilePath_ Then
+                        If sourceModelFullName = originalFilePath Then
                             refFileDesc.DocumentDescriptor.ReferencedFileDescriptor.ReplaceReference(newFilePath)
                         End If
                     Next
@@ -226,7 +220,7 @@ Public Class copyas
             Task.Run(Async Sub()
                          Await Task.Delay(3000)
                          Try
-                             DeleteSource(originalFilePath_)
+                             DeleteSource(originalFilePath)
                          Catch ex As Exception
                              MsgBox("删除源文件出现问题: " & ex.Message)
                          End Try

@@ -176,12 +176,12 @@ Namespace DORDERIX
                 assemblyBom.ExportBOMCustomization(xmlPath)
                 ' Captions come from every "property" element whose name attribute is "Caption",
                 ' in any case.
-                Dim caption = XDocument.Load(xmlPath) _
+                Dim captions = XDocument.Load(xmlPath) _
                     .Descendants("property") _
                     .Where(Function(x) String.Equals(CType(x.Attribute("name"), String), "Caption", StringComparison.OrdinalIgnoreCase)) _
                     .Select(Function(x) NormalizeCaption(x.Value)) _
                     .ToList()
-                Dim missing = RequiredBomColumns.Where(Function(col) Not caption.Contains(NormalizeCaption(col))).ToList()
+                Dim missing = RequiredBomColumns.Where(Function(col) Not captions.Contains(NormalizeCaption(col))).ToList()
                 If missing.Count > 0 Then
                     messages.Add("当前 BOM 缺少列: " & String.Join(", ", missing))
                     Return False
@@ -360,14 +360,14 @@ Namespace DORDERIX
         End Function
 
         Private Sub SetUserProperty(doc As Document, propertyName As String, value As String)
-            Dim property_ = doc.PropertySets(UserPropertySetName)
+            Dim userPropertySet = doc.PropertySets(UserPropertySetName)
             Try
                 ' A missing property throws on lookup, which leads to adding it. If the user
                 ' property set itself is missing, the exception reaches the caller and counts as
                 ' Failed.
-                property_(propertyName).Value = value
+                userPropertySet(propertyName).Value = value
             Catch
-                property_.Add(value, propertyName)
+                userPropertySet.Add(value, propertyName)
             End Try
         End Sub
 
@@ -394,7 +394,7 @@ Namespace DORDERIX
 
         Private Function NormalizeExcelHeader(value As String) As String
             If value Is Nothing Then Return ""
-            Return value.Replace(ChrW(13), " ").Replace(ChrW(10), " ").Trim().ToUpperInvariant()
+            Return value.Replace(vbCr, " ").Replace(vbLf, " ").Trim().ToUpperInvariant()
         End Function
 
         Private Function NormalizeCaption(value As String) As String

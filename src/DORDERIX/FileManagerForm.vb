@@ -330,10 +330,10 @@ Public Class FileManagerForm
             Dim item = TryCast(row.Tag, ManagedModelItem)
             If item Is Nothing Then Continue For
             Dim doc = FindOpenDocument(item.ModelPath)
-            Dim part As String = ""
+            Dim partNumber As String = ""
             Dim desc As String = ""
             If doc IsNot Nothing Then
-                part = GetPropertyValue(doc, "Design Tracking Properties", "Part Number")
+                partNumber = GetPropertyValue(doc, "Design Tracking Properties", "Part Number")
                 desc = GetPropertyValue(doc, "Inventor User Defined Properties", "名称")
             End If
 
@@ -341,19 +341,19 @@ Public Class FileManagerForm
             ' not open: Open would hand back the open document, read the same blank value and close
             ' it under the assembly that uses it.
             If doc Is Nothing Then
-                part = GetPropertyValueByOpening(item.ModelPath, "Design Tracking Properties", "Part Number")
+                partNumber = GetPropertyValueByOpening(item.ModelPath, "Design Tracking Properties", "Part Number")
             End If
             ' A blank description sends both fields to the file-name parse, but a part number
             ' already read from properties is kept. For example, property "P-7" with file "12345
             ' Plate" gives "P-7 Plate".
             If String.IsNullOrWhiteSpace(desc) Then
                 Dim parsed = ParseName(Path.GetFileNameWithoutExtension(item.ModelPath))
-                part = If(String.IsNullOrWhiteSpace(part), parsed.PartNumber, part)
+                partNumber = If(String.IsNullOrWhiteSpace(partNumber), parsed.PartNumber, partNumber)
                 desc = parsed.Description
             End If
 
             ' This only fills the grid; nothing is renamed until RunSafeRename.
-            row.Cells("NewName").Value = BuildFileBaseName(part, desc)
+            row.Cells("NewName").Value = BuildFileBaseName(partNumber, desc)
         Next
     End Sub
 
@@ -489,8 +489,8 @@ Public Class FileManagerForm
                 ' A subassembly is descended into, a replaced one too, so its copy takes the
                 ' replaced parts inside it.
                 If occ.Definition.Document.DocumentType = Inventor.DocumentTypeEnum.kAssemblyDocumentObject Then
-                    Dim sub1 = TryCast(occ.Definition.Document, Inventor.AssemblyDocument)
-                    If sub1 IsNot Nothing Then ReplaceOccurrences(sub1.ComponentDefinition.Occurrences, map)
+                    Dim subAssembly = TryCast(occ.Definition.Document, Inventor.AssemblyDocument)
+                    If subAssembly IsNot Nothing Then ReplaceOccurrences(subAssembly.ComponentDefinition.Occurrences, map)
                 End If
             Catch ex As Exception When Not isRead
                 ' An occurrence whose file cannot be read is logged and skipped, and the rest of the
