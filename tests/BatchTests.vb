@@ -1,5 +1,5 @@
 Imports System.Reflection
-' The batch windows a caller opens on an assembly (issue 9): batch export, file manager, BOM from Excel.
+' The batch windows a caller opens on an assembly: batch export, file manager, BOM from Excel.
 Public Class BatchTests
 
     ''' <summary>The control under root with that text (buttons, radio buttons, check boxes, tabs are found by their caption).</summary>

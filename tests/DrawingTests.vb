@@ -1,4 +1,4 @@
-' Drawing jobs through the add-in (issue 6): printing, PDF/DWG export, parts lists, notes, template
+' Drawing jobs through the add-in: printing, PDF/DWG export, parts lists, notes, template
 ' refresh, parts-list column widths, dimension texts and balloon order.
 Public Class DrawingTests
 

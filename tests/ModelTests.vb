@@ -1,4 +1,4 @@
-' Model jobs (issue 7): copy design, sheet-metal plates, component replacement, colours, work planes,
+' Model jobs: copy design, sheet-metal plates, component replacement, colours, work planes,
 ' centre of gravity, sheet-metal thickness and flat pattern.
 Public Class ModelTests
 

@@ -1,6 +1,6 @@
 Imports System.Xml.Linq
 
-' The side panel's document-property jobs (issue 5): 提取, 写入, the per-field buttons, copy, open, refresh, material.
+' The side panel's document-property jobs: 提取, 写入, the per-field buttons, copy, open, refresh, material.
 Public Class PanelTests
     Private Const Ask = "是否确定将表中数据写入选中的零件？" & vbCrLf & "选中零件模型文档名："
     Private Shared ReadOnly BoxNames As String() = {"DaihaoTextBox", "MingchengTextBox", "CailiaoTextBox", "BiaozhuTextBox", "ZhongliangTextBox", "ShejiTextBox", "BeizhuTextBox", "LiaoHaoTextBox"}

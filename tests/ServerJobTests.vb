@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports Newtonsoft.Json
 
-' The parts-list server jobs through the add-in (issue 8): sync, data extraction, total list with
+' The parts-list server jobs through the add-in: sync, data extraction, total list with
 ' Excel export, stock, material codes, the Vault, the version label.
 Public Class ServerJobTests
     Private Const Hidden = BindingFlags.NonPublic Or BindingFlags.Instance

@@ -1,5 +1,5 @@
 ' The start: the stand-in CAD program loads the add-in and activates it, and the jobs of its ribbon
-' tab and its panel's refresh (issue: stand-in and start).
+' tab and its panel's refresh.
 Public Class StartTests
 
     ''' <summary>Each ribbon as "ribbon: tab › panel: buttons › panel: …"; a split button's controls joined by "+".</summary>

@@ -2,8 +2,8 @@ Imports System.Reflection
 Imports Newtonsoft.Json.Linq
 Imports G = SELNOTRA.Globals
 
-' Windows and helpers nothing in the add-in opens or calls yet, opened and called as a caller would
-' (issue 9): login, new file, parts-list sync, picking, Excel, pictures, HTTP and the global helpers.
+' Windows and helpers nothing in the add-in opens or calls yet, opened and called as a caller would:
+' login, new file, parts-list sync, picking, Excel, pictures, HTTP and the global helpers.
 Public Class WindowTests
 
     Private Const Flags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
