@@ -111,10 +111,6 @@ Public Module Globals
             Using bw As New BinaryWriter(fs)
                 bw.Write(byteTemp)
                 bw.Flush()
-                bw.Close()
-                bw.Dispose()
-                fs.Close()
-                fs.Dispose()
             End Using
         End Using
         Return True
